@@ -19,6 +19,8 @@ namespace DiagDevDiagXML
         public virtual extern void StartCanSpy([In, MarshalAs(UnmanagedType.Interface)] MSXML2.IXMLDOMElement Elt);
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x60030011)]
         public virtual extern void StopCanSpy();
+        public virtual extern event __DiagDevDiagSpy_DoneEventHandler Done;
+        public virtual extern event __DiagDevDiagSpy_UpdateSpyEventHandler UpdateSpy;
     }
 
     [ComImport, Guid("618CB43C-7115-4C93-8A3E-72CB0EC5F756"), TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDual | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
@@ -101,8 +103,10 @@ namespace DiagDevDiagXML
     [ComImport, Guid("3AF990BA-2E90-11D5-8242-00A0246F415C"), TypeLibType(TypeLibTypeFlags.FCanCreate), ClassInterface(ClassInterfaceType.None)]
     public class DiagDevDiagInterfaceClass : _DiagDevDiagInterface, DiagDevDiagInterface, XMLScriptDiag._DiagInterface
     {
-        [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), SpecialName]
-        public virtual extern void set_BoardName([In, MarshalAs(UnmanagedType.BStr)] string p0);
+        [SpecialName]
+        public virtual extern void _VtblGap7_3();
+        public virtual extern XMLScriptDiag.DiagInterface Interface { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x68030000)] [return: MarshalAs(UnmanagedType.Interface)] get; }
+        public virtual extern string BoardName { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)] [param: In, MarshalAs(UnmanagedType.BStr)] set; }
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public virtual extern void ExecXml([In, MarshalAs(UnmanagedType.Interface)] MSXML2.IXMLDOMDocument2 Script);
         /// <summary>

@@ -116,44 +116,103 @@ namespace DDT2000BuilderLibXml
         public virtual extern void ExportUceToXml([In, Out, MarshalAs(UnmanagedType.BStr)] ref string fileName);
         [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60030016)]
         public virtual extern void ImportUceFromXml([In, Out, MarshalAs(UnmanagedType.BStr)] ref string fileName);
+        [MethodImpl(MethodImplOptions.InternalCall)]
+        public virtual extern void add_WarningInfo(__DDT2000LibXml_WarningInfoEventHandler handler);
+        [MethodImpl(MethodImplOptions.InternalCall)]
+        public virtual extern void remove_WarningInfo(__DDT2000LibXml_WarningInfoEventHandler handler);
     }
 
-    [ComImport, Guid("F7EDE64D-CFD7-4EDA-813B-387AC5110716"), ClassInterface(ClassInterfaceType.None), TypeLibType(TypeLibTypeFlags.FCanCreate)]
+    /// <summary>
+    /// One data of a target (Data of the description), held by managed code: 008's data inherits it.
+    /// </summary>
+    [Guid("F7EDE64D-CFD7-4EDA-813B-387AC5110716"), ClassInterface(ClassInterfaceType.None), TypeLibType(TypeLibTypeFlags.FCanCreate)]
     public class DataItemClass : _DataItem, DataItem
     {
-        [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60030012)]
-        public virtual extern void clear();
+        private TargetItem m_parent;
+        public string dataName { get; set; }
+        /// <summary>
+        /// Size in bits, also for byte data (8 per byte).
+        /// </summary>
+        public int NumberBits { get; set; }
+        public bool Signe { get; set; }
+        public bool numerique { get; set; }
+        public bool Ascii { get; set; }
+        public bool liste { get; set; }
+        public string Unite { get; set; }
+        /// <summary>
+        /// Scaled value = (CoeffA * raw + CoeffB) / CoeffC.
+        /// </summary>
+        public double CoeffA { get; set; }
+        public double CoeffB { get; set; }
+        public double CoeffC { get; set; }
+        public DataListeItems DataListes { get; set; }
+
+        public DataItemClass()
+        {
+            clear();
+        }
+
+        /// <summary>
+        /// Back to the defaults of a new data: 8 bits, numeric, unsigned, (1 * raw + 0) / 1, no list.
+        /// </summary>
+        [DispId(0x60030012)]
+        public virtual void clear()
+        {
+            dataName = "";
+            NumberBits = 8;
+            Signe = false;
+            numerique = true;
+            Ascii = false;
+            liste = false;
+            Unite = "";
+            CoeffA = 1;
+            CoeffB = 0;
+            CoeffC = 1;
+            DataListes = new DataListeItemsClass();
+        }
         /// <summary>
         /// Takes IXMLDOMNode rather than IXMLDOMElement, unlike the category wrappers, so any node
         /// type is accepted as the parent.
         /// </summary>
-        [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60030013)]
-        public virtual extern void createXMLnode([In, Out, MarshalAs(UnmanagedType.Interface)] ref MSXML2.IXMLDOMDocument2 odoc, [In, Out, MarshalAs(UnmanagedType.Interface)] ref MSXML2.IXMLDOMNode reqNode);
-        [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60030014)]
-        public virtual extern void loadXml([In, Out, MarshalAs(UnmanagedType.Interface)] ref MSXML2.IXMLDOMDocument2 odoc, [In, Out, MarshalAs(UnmanagedType.Interface)] ref MSXML2.IXMLDOMNode parNode);
+        [DispId(0x60030013)]
+        public virtual void createXMLnode([In, Out, MarshalAs(UnmanagedType.Interface)] ref MSXML2.IXMLDOMDocument2 odoc, [In, Out, MarshalAs(UnmanagedType.Interface)] ref MSXML2.IXMLDOMNode reqNode) { throw new NotSupportedException("DataItem XML is read and written by the description readers"); }
+        [DispId(0x60030014)]
+        public virtual void loadXml([In, Out, MarshalAs(UnmanagedType.Interface)] ref MSXML2.IXMLDOMDocument2 odoc, [In, Out, MarshalAs(UnmanagedType.Interface)] ref MSXML2.IXMLDOMNode parNode) { throw new NotSupportedException("DataItem XML is read and written by the description readers"); }
         [return: MarshalAs(UnmanagedType.Interface)]
-        [DispId(0x6803000f), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern TargetItem get_parent();
+        [DispId(0x6803000f)]
+        public virtual TargetItem get_parent() { return m_parent; }
         [return: MarshalAs(UnmanagedType.Interface)]
-        [DispId(0x6803000e), MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern DataListeItems get_DataListes();
+        [DispId(0x6803000e)]
+        DataListeItems _DataItem.get_DataListes() { return DataListes; }
         /// <summary>
-        /// If parent is omitted, the IDispatchConstant attribute passes a dispatch-typed missing
-        /// value rather than a plain null variant.
+        /// A copy of the same class with its own list; it belongs to parent (none when omitted).
         /// </summary>
-        [DispId(0x60030015), MethodImpl(MethodImplOptions.InternalCall)]
+        [DispId(0x60030015)]
         [return: MarshalAs(UnmanagedType.Interface)]
-        public virtual extern DataItem clone([In, Optional, MarshalAs(UnmanagedType.Interface), IDispatchConstant] TargetItem parent);
+        public virtual DataItem clone([In, MarshalAs(UnmanagedType.Interface), IDispatchConstant] TargetItem parent = null)
+        {
+            DataItemClass copy = (DataItemClass) MemberwiseClone();
+            copy.m_parent = parent;
+            copy.DataListes = new DataListeItemsClass();
+            if (DataListes != null)
+            {
+                foreach (DataListeItem item in DataListes)
+                {
+                    copy.DataListes.Add(item.Valeur, item.libelle);
+                }
+            }
+            return copy;
+        }
         /// <summary>
         /// Shares DispId 0x6803000f with get_parent, so both address one COM property.
         /// </summary>
-        [MethodImpl(MethodImplOptions.InternalCall), DispId(0x6803000f)]
-        public virtual extern void set_parent([In, Out, MarshalAs(UnmanagedType.Interface)] ref TargetItem p0);
+        [DispId(0x6803000f)]
+        public virtual void set_parent([In, Out, MarshalAs(UnmanagedType.Interface)] ref TargetItem p0) { m_parent = p0; }
         /// <summary>
         /// Shares DispId 0x6803000e with get_DataListes, so both address one COM property.
         /// </summary>
-        [MethodImpl(MethodImplOptions.InternalCall), DispId(0x6803000e)]
-        public virtual extern void set_DataListes([In, Out, MarshalAs(UnmanagedType.Interface)] ref DataListeItems p0);
+        [DispId(0x6803000e)]
+        void _DataItem.set_DataListes([In, Out, MarshalAs(UnmanagedType.Interface)] ref DataListeItems p0) { DataListes = p0; }
     }
 
     [ComImport, Guid("C8283213-3865-4825-9BD5-5794FBC889D0"), ClassInterface(ClassInterfaceType.None), TypeLibType(TypeLibTypeFlags.FCanCreate)]
