@@ -109,6 +109,7 @@ Public Class Requetes
 
         ' The first match in list order wins. Nothing is returned when no request matches.
         For Each r In CollRequete
+            If r.requete.Length > fctRequest.Length Then Continue For ' a shorter request cannot match
             ReDim fctRequestMask(fctRequest.Length)
             ReDim x(fctRequest.Length)
 
