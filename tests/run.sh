@@ -12,6 +12,8 @@ for p in tests/*/*.vbproj; do
 done
 runner=$(find "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48" -name xunit.console.exe | head -1)
 export MONO_IOMAP=all
+# The panels open the ECU database of the per-user setting: point it at the stand-in.
+bash stubs/setup-database.sh
 status=0
 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "${dlls[@]}" -noshadow 2>&1 | tee /tmp/xunit-out.txt || status=$?
 awk '/Total: +[0-9]+/ { gsub(",", ""); for (i = 1; i <= NF; i++) { if ($i == "Total:") t += $(i+1); if ($i == "Failed:") f += $(i+1); if ($i == "Errors:") e += $(i+1) } }

@@ -209,8 +209,8 @@ Public Class Form1
             GroupBox1.Visible = True
             ' Centres the panel in the active form. For example, a width of 832 and a group width
             ' of 728 give Left = 416 - 364 = 52.
-            GroupBox1.Left = (Form.ActiveForm.Width / 2) - (GroupBox1.Width / 2)
-            GroupBox1.Top = (Form.ActiveForm.Height / 2) - (GroupBox1.Height / 2)
+            GroupBox1.Left = (Me.Width / 2) - (GroupBox1.Width / 2)
+            GroupBox1.Top = (Me.Height / 2) - (GroupBox1.Height / 2)
 
             nomProject = ProjectDialog1.FileName
 
@@ -366,8 +366,8 @@ Public Class Form1
             'show the project config for opening
             Label4.Text = "Import Project  :" & ImportDialog1.FileName
             Importgroup.Visible = True
-            Importgroup.Left = (Form.ActiveForm.Width / 2) - (Importgroup.Width / 2)
-            Importgroup.Top = (Form.ActiveForm.Height / 2) - (Importgroup.Height / 2)
+            Importgroup.Left = (Me.Width / 2) - (Importgroup.Width / 2)
+            Importgroup.Top = (Me.Height / 2) - (Importgroup.Height / 2)
 
 
             'stream part

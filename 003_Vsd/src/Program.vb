@@ -1,0 +1,5 @@
+Module Program
+    Sub Main()
+        Application.Run(New Form1)
+    End Sub
+End Module
