@@ -19,7 +19,7 @@ Partial Public Class ReqSpec_module
         InitializeComponent()
         ' This constructor does not set SelectedRequest; the handlers use it, so InitModule must
         ' run before the user changes anything.
-        Lbl_Request.Text = req.Nom + " | Request: " + Fonction.byteToString(req.requete) + " | Mask : " + Fonction.byteToString((req.getMask))
+        Lbl_Request.Text = req.Nom + " | Request: " + byteToString(req.requete) + " | Mask : " + byteToString((req.getMask))
 
         'Add any initialization after the InitializeComponent() call
 
@@ -34,8 +34,8 @@ Partial Public Class ReqSpec_module
             SelectedRequest = request
             Selectedfonction = ecuFunction
             Me.Enabled = True
-            Lbl_Request.Text = request.Nom + " | Request: " + Fonction.byteToString(request.requete) + " | Mask : " + Fonction.byteToString((request.getMask))
-            TextBox1.Text = Fonction.byteToString(request.getFixedAnswer(Nothing))
+            Lbl_Request.Text = request.Nom + " | Request: " + byteToString(request.requete) + " | Mask : " + byteToString((request.getMask))
+            TextBox1.Text = byteToString(request.getFixedAnswer(Nothing))
             Lbl_Request.Tag = request.Nom
             ' No reply wins over list answer, which wins over negative or positive; the DTC editor
             ' is only set up in the last case.
@@ -70,7 +70,7 @@ Partial Public Class ReqSpec_module
         SelectedRequest.NegativeAnswer = RadioButtonNegAnswer.Checked
         SelectedRequest.AnswerByList = Not RadioButtonNegAnswer.Checked
         SelectedRequest.Noreply = False
-        TextBox1.Text = Fonction.byteToString(SelectedRequest.getFixedAnswer(Nothing))
+        TextBox1.Text = byteToString(SelectedRequest.getFixedAnswer(Nothing))
     End Sub
 
     Private Sub RadioButtonPosAnswer_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButtonPosAnswer.CheckedChanged
@@ -78,7 +78,7 @@ Partial Public Class ReqSpec_module
             SelectedRequest.NegativeAnswer = Not RadioButtonPosAnswer.Checked
             SelectedRequest.AnswerByList = Not RadioButtonPosAnswer.Checked
             SelectedRequest.Noreply = False
-            TextBox1.Text = Fonction.byteToString(SelectedRequest.getFixedAnswer(Nothing))
+            TextBox1.Text = byteToString(SelectedRequest.getFixedAnswer(Nothing))
         End If
     End Sub
 
@@ -124,7 +124,7 @@ Partial Public Class ReqSpec_module
             ' SelectedIndexChanged fires on choosing an item, not on typing, and the "11" set at
             ' start up is not written to NegativeCode until an item is chosen.
             SelectedRequest.NegativeCode = CByte(data.stringToHex(ComboBox1.Text))
-            TextBox1.Text = Fonction.byteToString(SelectedRequest.getFixedAnswer(Nothing))
+            TextBox1.Text = byteToString(SelectedRequest.getFixedAnswer(Nothing))
         End If
 
     End Sub
@@ -215,7 +215,7 @@ Partial Public Class ReqSpec_module
                 Next
                 .setFixAnswer(dtcAnswer)
                 ' Only Positive shows the bytes; other modes keep their own text in TextBox1.
-                If RadioButtonPosAnswer.Checked Then TextBox1.Text = Fonction.byteToString(.getFixedAnswer(Nothing))
+                If RadioButtonPosAnswer.Checked Then TextBox1.Text = byteToString(.getFixedAnswer(Nothing))
 
 
             End If
