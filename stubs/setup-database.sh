@@ -11,4 +11,9 @@ mkdir -p "$key"
 [ -f "$key/values.xml" ] || printf '<values>\n</values>\n' > "$key/values.xml"
 sed -z -i -E 's#<value name="ServerName"[^>]*>[^<]*</value>\n?##' "$key/values.xml"
 sed -i "s#</values>#<value name=\"ServerName\" type=\"string\">${url//&/\\&}</value>\n</values>#" "$key/values.xml"
+# The installation also creates the key Diag\Scan, which the database selector writes its project,
+# custom folder and last zone to (it opens it for writing and does not create it); values kept.
+scan="$HOME/.mono/registry/CurrentUser/software/vb and vba program settings/ddt/diag/scan"
+mkdir -p "$scan"
+[ -f "$scan/values.xml" ] || printf '<values>\n</values>\n' > "$scan/values.xml"
 echo "ServerName = $url"

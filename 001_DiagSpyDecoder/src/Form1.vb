@@ -197,8 +197,9 @@ Public Class Form1
 
             With lv
 
-                ' The K row has no numeric Id, and CInt on it would throw.
-                If .Text = "K" Then
+                ' The K row has no numeric Id, and CInt on it would throw. Ids 14, 13 and 3 keep the
+                ' labels that MenuItem2_Click gives them over any address or frame.
+                If .Text = "K" Or .Text = "14" Or .Text = "13" Or .Text = "3" Then
                     Continue For
                 End If
 
@@ -576,7 +577,7 @@ Public Class Form1
                     ElseIf b.Length >= 2 AndAlso ((b(0) = &H21) And b(1) >= &HF0 And ((b(1) And 1) = 0)) Then
                         Me.Text = "Diag Spy Decoder - Programming Ident Info"
                         Me.SetDataFormats(Me.IdentRequestFormat)
-                    ElseIf b.Length >= 2 AndAlso ((b(0) = &H21) And b(1) >= &HF0) And ((b(1) And 1) = 1) Then
+                    ElseIf b.Length >= 2 AndAlso ((b(0) = &H21) And b(1) >= &HF0 And ((b(1) And 1) = 1)) Then
                         Me.Text = "Diag Spy Decoder - Programming Log Info"
                         ' Log requests carry the same zone field as identification requests, so
                         ' IdentRequestFormat serves both.
@@ -599,7 +600,7 @@ Public Class Form1
                     ElseIf b.Length >= 2 AndAlso ((b(0) = &H61) And b(1) >= &HF0 And ((b(1) And 1) = 0)) Then
                         Me.Text = "Diag Spy Decoder - Programming Ident Info"
                         Me.SetDataFormats(Me.IdentFormat)
-                    ElseIf b.Length >= 2 AndAlso ((b(0) = &H61) And b(1) >= &HF0) And ((b(1) And 1) = 1) Then
+                    ElseIf b.Length >= 2 AndAlso ((b(0) = &H61) And b(1) >= &HF0 And ((b(1) And 1) = 1)) Then
                         Me.Text = "Diag Spy Decoder - Programming Log Info"
                         Me.SetDataFormats(Me.LogFormat)
                     ElseIf b.Length >= 1 AndAlso b(0) = &H67 Then
@@ -1325,7 +1326,11 @@ Public Class Form1
                         Catch e As Exception
                         End Try
 
-                        Dim ResultSentLength As Integer = Me.tr.Ids.Item(ddf.XId).Count
+                        Dim ResultSentLength As Integer = 0
+                        Try
+                            ResultSentLength = Me.tr.Ids.Item(ddf.XId).Count
+                        Catch e As Exception
+                        End Try
                         ReDim ListItems(ResultSentLength + ResultReceivedLength - 1)
                         For i = 0 To tr.Events.Count - 1
                             ce = CType(tr.Events.Item(i), DiagSpyDecoder.TimedEvent)
