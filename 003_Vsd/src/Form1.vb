@@ -534,6 +534,7 @@ Public Class Form1
         Catch ex As Exception
             Importgroup.Visible = False
             Ihm12.Visible = True
+            Exit Sub
         End Try
 
         MsgBox("Import done sucessfully", MsgBoxStyle.ApplicationModal + MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Ready to load project")

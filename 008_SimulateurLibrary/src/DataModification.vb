@@ -79,9 +79,12 @@ Public Class DataModification
             Next
             Lbl_listval.Text = mvar_data.getValue.ToString
             Numeric_DecVal.Tag = mvar_data
+            Numeric_DecVal.Value = mvar_data.getValue
         End If
         'numérique sans liste
         If mvar_data.numerique And Not mvar_data.liste Then
+            ' Until the Tag is set again below, NumericUpDown1's changes are not the user's.
+            NumericUpDown1.Tag = Nothing
             Lbl_Unit.Text = "Unit : " + mvar_data.Unite
             If Not mvar_data.Signe Then
                 ' Unsigned range is 0 to 2^N - 1, for example 255 for 8 bits.
@@ -101,7 +104,7 @@ Public Class DataModification
             NumericUpDown2.Minimum = ((mvar_data.CoeffA * CDbl(NumericUpDown1.Minimum)) + mvar_data.CoeffB) / (mvar_data.CoeffC)
             Try
                 NumericUpDown1.Value = CDec(mvar_data.getValue)
-                NumericUpDown2.Value = CDec(mvar_data.getValue)
+                NumericUpDown2.Value = ((mvar_data.CoeffA * CDbl(mvar_data.getValue)) + mvar_data.CoeffB) / (mvar_data.CoeffC)
             Catch
                 ' A stored value the controls reject falls back to their maximum.
                 NumericUpDown1.Value = NumericUpDown1.Maximum
@@ -172,6 +175,12 @@ Public Class DataModification
         RaiseEvent DataChange(mvar_data)
     End Sub
     ' numérique sans liste
+    Private Sub NumericUpDown1_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown1.ValueChanged
+        ' Mono raises neither Click nor KeyUp for the spin buttons or a typed value. Values set by
+        ' ShowDataModification (Tag not set yet) or while the hex box is typed in are not applied here.
+        If NumericUpDown1.Tag IsNot Nothing And Not HexBox1.Focused Then NumericUpDown1_Click(sender, e)
+    End Sub
+    ' numérique sans liste
     Private Sub NumericUpDown1_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles NumericUpDown1.KeyUp
         ' Typed values take the same path as spinner clicks.
         NumericUpDown1_Click(Nothing, Nothing)
@@ -187,6 +196,7 @@ Public Class DataModification
                     ' (2*Max + 2), i.e. hex - 2^N. For N=8, 0xFF gives -(127 - 128 + 2) = -1.
                     NumericUpDown1.Value = -(NumericUpDown1.Maximum - (HexBox1.Value - NumericUpDown1.Maximum) + 2)
                 End If
+                mvar_data.setValue(CInt(NumericUpDown1.Value))
 
 
             Catch

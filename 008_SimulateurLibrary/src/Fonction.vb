@@ -136,6 +136,7 @@ Public Class Fonction
     ''' <summary>
     ''' A data took a new value or text (the argument that does not apply is Long.MinValue or
     ''' "-*@NOT@*-"): every answer holding it follows, then the other data read back from those bytes.
+    ''' A DTC request's answer follows its DTC records only, as the DTC editor builds it.
     ''' </summary>
     Public Sub dataChanged(ByVal name As String, ByVal value As Long, ByVal text As String, ByVal fromRequest As Boolean)
         Dim d As data = donnees.findDataByName(name)
@@ -162,7 +163,7 @@ Public Class Fonction
 
     Private Sub updateRequests(ByVal d As data)
         For Each r As Requete In Requetes
-            If r.isDataposexist(d.dataName) Then r.UpdateData(d.dataName, d.getValue, d.getText)
+            If r.isDataposexist(d.dataName) And Not r.isDtc Then r.UpdateData(d.dataName, d.getValue, d.getText)
         Next
     End Sub
 

@@ -208,13 +208,18 @@ Public Class Ihm1
 
     ''' <summary>
     ''' Throws "NewDone" when it leaves a new empty project, any other message when the open
-    ''' project stays.
+    ''' project stays. A refused file is reported to the user here, with its reason.
     ''' </summary>
     Public Sub loadListEcu()
         Dim dlg As New OpenFileDialog
         dlg.Filter = "Simulator project (*.xml)|*.xml"
         If dlg.ShowDialog() <> DialogResult.OK Then Throw New Exception(IIf(haveEcu, "Cancel", "NewDone"))
-        openProject(dlg.FileName)
+        Try
+            openProject(dlg.FileName)
+        Catch ex As Exception When ex.Message <> "Cancel"
+            MsgBox("Cannot open project " & dlg.FileName & " : " & If(ex.InnerException, ex).Message, MsgBoxStyle.Critical)
+            Throw
+        End Try
     End Sub
 
     ''' <summary>

@@ -34,6 +34,7 @@ Partial Public Class ReqSpec_module
             SelectedRequest = request
             Selectedfonction = ecuFunction
             Me.Enabled = True
+            ComboBox1.Text = request.NegativeCode.ToString("X2")
             Lbl_Request.Text = request.Nom + " | Request: " + byteToString(request.requete) + " | Mask : " + byteToString((request.getMask))
             TextBox1.Text = byteToString(request.getFixedAnswer(Nothing))
             Lbl_Request.Tag = request.Nom
@@ -113,16 +114,15 @@ Partial Public Class ReqSpec_module
 
     Private Sub ShowReply1_OkButonClick() Handles ShowReply1.OkButonClick
         ShowReply1.Dock = DockStyle.None
-        ShowReply1.Visible = False
-        Panel1.Visible = True
-        DtC_Control1.Visible = True
+        ' The panel shows again what it shows for this request: the DTC editor only for a DTC request.
+        InitModule(SelectedRequest, Selectedfonction)
 
     End Sub
 
     Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
         If SelectedRequest IsNot Nothing Then
-            ' SelectedIndexChanged fires on choosing an item, not on typing, and the "11" set at
-            ' start up is not written to NegativeCode until an item is chosen.
+            ' SelectedIndexChanged fires on choosing an item, not on typing; InitModule shows the
+            ' request's own code.
             SelectedRequest.NegativeCode = CByte(data.stringToHex(ComboBox1.Text))
             TextBox1.Text = byteToString(SelectedRequest.getFixedAnswer(Nothing))
         End If

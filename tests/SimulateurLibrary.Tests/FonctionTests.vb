@@ -114,6 +114,10 @@ Public Class FonctionTests
         Assert.True(f.Requetes.findRequestByName("DTC").isDtc)
         Assert.False(f.Requetes.findRequestByName("Ident").isDtc)
         Assert.Equal("0257000000000000", Frames(f, "0317FF00"))
+        ' A data of the DTC request changed elsewhere leaves its answer to its records.
+        f.Requetes.findRequestByName("DTC").setFixAnswer(Fonction.getByteArrayByString("5701C12300", -1))
+        f.dataChanged("FirstDTC", &H1111, "-*@NOT@*-", False)
+        Assert.Equal("055701C123000000", Frames(f, "0317FF00"))
     End Sub
 
     <Fact>

@@ -1,3 +1,7 @@
+' FonctionTests and Ihm1Tests both point the board at their frame file through the process-wide
+' DIAGBOARD_IN: their classes run one after the other.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Ihm1, the simulator panel: projects kept in the folder Vsd's export and import use, and the
 ''' simulation answering through the stand-in board.
@@ -7,9 +11,13 @@ Public Class Ihm1Tests
         "<Request Name='Values'><Sent><SentBytes>2101</SentBytes></Sent><Received MinBytes='7'><ReplyBytes>6101</ReplyBytes>" &
         "<DataItem Name='Speed' FirstByte='3'/><DataItem Name='Supplier' FirstByte='5'/></Received></Request>" &
         "<Request Name='High'><Sent><SentBytes>2102</SentBytes></Sent><Received MinBytes='2'><ReplyBytes>6102</ReplyBytes></Received></Request>" &
+        "<Request Name='Engine'><Sent><SentBytes>2103</SentBytes></Sent><Received MinBytes='5'><ReplyBytes>6103820002</ReplyBytes>" &
+        "<DataItem Name='Temp' FirstByte='3'/><DataItem Name='Trim' FirstByte='4'/><DataItem Name='Type' FirstByte='5'/><DataItem Name='Fan' FirstByte='5' BitOffset='6'/></Received></Request>" &
         "<Request Name='DTC'><Sent><SentBytes>17FF00</SentBytes></Sent><Received MinBytes='2'><DataItem Name='FirstDTC' FirstByte='3'/></Received></Request>" &
         "</Requests><Datas><Data Name='Speed'><Bits count='16'/></Data><Data Name='Supplier'><Bytes count='3' ascii='1'/></Data>" &
-        "<Data Name='FirstDTC'><Bits count='16'/></Data></Datas></Target></xml>"
+        "<Data Name='FirstDTC'><Bits count='16'/></Data><Data Name='Temp'><Bits><Scaled Offset='-40'/></Bits></Data>" &
+        "<Data Name='Trim'><Bits signed='1'/></Data><Data Name='Type'><Bits count='4'/></Data>" &
+        "<Data Name='Fan'><Bits count='2'><List><Item Value='1' Text='Low'/><Item Value='2' Text='High'/></List></Bits></Data></Datas></Target></xml>"
 
     Private Shared ReadOnly Temp As String = IO.Path.GetTempPath()
 
@@ -102,6 +110,48 @@ Public Class Ihm1Tests
         Finally
             Environment.SetEnvironmentVariable("DIAGBOARD_IN", Nothing)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub DataEditorAppliesTheUsersValuesAndShowingChangesNone()
+        Using frm As New Form
+            Dim ihm As New Ihm1 With {.Dock = DockStyle.Fill}
+            frm.Controls.Add(ihm)
+            frm.Show()
+            ihm.openProject(WriteProject("Ihm1TestsEdit", "", Data))
+            Dim tab As TabPage = ihm.Controls.Find("TabPageData", True)(0)
+            CType(tab.Parent, TabControl).SelectedTab = tab
+            Dim dm As Control = tab.Controls.Find("DataModification1", False)(0)
+            Dim c As Func(Of String, Control) = Function(name) dm.Controls.Find(name, True)(0)
+            Dim show As Action(Of String) = Sub(name) CType(tab.Controls.Find("ListBoxData", False)(0), ListBox).SelectedItem = name
+            Dim answer As Func(Of String) = Function() Fonction.byteToString(ihm.fonc.Requetes.findRequestByName("Engine").getFixedAnswer(Nothing))
+            ' Raw 130 of Temp (offset -40) shows as 90 in the scaled box; showing it changes nothing.
+            show("Temp")
+            Assert.Equal(90D, CType(c("NumericUpDown2"), NumericUpDown).Value)
+            Assert.Equal("6103820002", answer())
+            ' The decimal box of a 4-bit data takes the value spun or typed there; showing it, with its
+            ' smaller range, changes nothing.
+            Dim changes As Integer
+            AddHandler CType(dm, DataModification).DataChange, Sub() changes += 1
+            show("Type")
+            Assert.Equal(0, changes)
+            CType(c("NumericUpDown1"), NumericUpDown).Value = 5
+            Assert.Equal("6103820052", answer())
+            ' A signed value typed in the hex box reaches the data and its answer.
+            show("Trim")
+            Dim hex As Control = c("HexBox1")
+            hex.Focus()
+            hex.Text = "F6"
+            GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(hex, {New KeyEventArgs(Keys.D6)})
+            Assert.Equal(-10, ihm.fonc.donnees.findDataByName("Trim").getValue)
+            Assert.Equal("610382F652", answer())
+            ' The list's other value box shows Fan's own value: Decimal to Hexa and back changes nothing.
+            show("Fan")
+            Assert.Equal(2D, CType(c("Numeric_DecVal"), NumericUpDown).Value)
+            CType(c("Heval"), RadioButton).Checked = True
+            CType(c("Dec_Val"), RadioButton).Checked = True
+            Assert.Equal("610382F652", answer())
+        End Using
     End Sub
 
     <Fact>
