@@ -114,8 +114,10 @@ Partial Public Class ReqSpec_module
 
     Private Sub ShowReply1_OkButonClick() Handles ShowReply1.OkButonClick
         ShowReply1.Dock = DockStyle.None
-        ' The panel shows again what it shows for this request: the DTC editor only for a DTC request.
-        InitModule(SelectedRequest, Selectedfonction)
+        ShowReply1.Visible = False
+        Panel1.Visible = True
+        ' The DTC editor shows again where InitModule shows it: a DTC request answered positive or negative.
+        DtC_Control1.Visible = SelectedRequest.isDtc And Not SelectedRequest.Noreply And Not SelectedRequest.AnswerByList
 
     End Sub
 
