@@ -12,6 +12,8 @@ Public Class DataModification
     Public Event DataChange(ByVal data As data)
     Dim mvar_data As data
     Public isAscii As Boolean
+    ' True while HexBox1_KeyUp sets NumericUpDown1 from the hex box.
+    Dim fromHexBox As Boolean
 
     Public Sub New()
         MyBase.New()
@@ -80,6 +82,7 @@ Public Class DataModification
             Lbl_listval.Text = mvar_data.getValue.ToString
             Numeric_DecVal.Tag = mvar_data
             Numeric_DecVal.Value = mvar_data.getValue
+            HexBox2.Value = mvar_data.getValue
         End If
         'numérique sans liste
         If mvar_data.numerique And Not mvar_data.liste Then
@@ -177,8 +180,8 @@ Public Class DataModification
     ' numérique sans liste
     Private Sub NumericUpDown1_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumericUpDown1.ValueChanged
         ' Mono raises neither Click nor KeyUp for the spin buttons or a typed value. Values set by
-        ' ShowDataModification (Tag not set yet) or while the hex box is typed in are not applied here.
-        If NumericUpDown1.Tag IsNot Nothing And Not HexBox1.Focused Then NumericUpDown1_Click(sender, e)
+        ' ShowDataModification (Tag not set yet) or by HexBox1_KeyUp are not applied here.
+        If NumericUpDown1.Tag IsNot Nothing And Not fromHexBox Then NumericUpDown1_Click(sender, e)
     End Sub
     ' numérique sans liste
     Private Sub NumericUpDown1_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles NumericUpDown1.KeyUp
@@ -187,6 +190,7 @@ Public Class DataModification
     End Sub
     ' numérique sans liste
     Private Sub HexBox1_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles HexBox1.KeyUp
+        fromHexBox = True
         If HexBox1.Signed Then
             Try
                 If HexBox1.Value <= NumericUpDown1.Maximum Then
@@ -211,6 +215,7 @@ Public Class DataModification
                 NumericUpDown1.Value = NumericUpDown1.Maximum
             End Try
         End If
+        fromHexBox = False
 
         ' Tag is set only at the end of the plain numeric setup in ShowDataModification. Until
         ' then, no physical value is computed and no event is raised.

@@ -145,12 +145,21 @@ Public Class Ihm1Tests
             GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(hex, {New KeyEventArgs(Keys.D6)})
             Assert.Equal(-10, ihm.fonc.donnees.findDataByName("Trim").getValue)
             Assert.Equal("610382F652", answer())
-            ' The list's other value box shows Fan's own value: Decimal to Hexa and back changes nothing.
+            ' Spun while the hex box keeps the focus, the decimal box still applies its value.
+            CType(c("NumericUpDown1"), NumericUpDown).Value = -20
+            Assert.Equal("610382EC52", answer())
+            ' The list's other value box shows Fan's own value, in Decimal and in Hexa; switching
+            ' between them changes nothing.
             show("Fan")
             Assert.Equal(2D, CType(c("Numeric_DecVal"), NumericUpDown).Value)
             CType(c("Heval"), RadioButton).Checked = True
+            Assert.Equal("610382EC52", answer())
+            show("Temp")
+            ihm.fonc.dataChanged("Fan", 1, "-*@NOT@*-", False)
+            show("Fan")
+            Assert.Equal("01", c("HexBox2").Text)
             CType(c("Dec_Val"), RadioButton).Checked = True
-            Assert.Equal("610382F652", answer())
+            Assert.Equal("610382EC51", answer())
         End Using
     End Sub
 
