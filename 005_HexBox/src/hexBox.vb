@@ -21,8 +21,10 @@ Public Class hexBox
         Else
             e.Handled = True
         End If
-        ' Tells the next TextChanged whether the change came from backspace.
-        If Asc(e.KeyChar) = 8 Then delkey = True Else delkey = False
+        ' Tells the next TextChanged whether the change came from backspace on the caret or on one
+        ' selected digit (the "0" the padding selects); a selection of several digits is only
+        ' deleted, and a backspace at the start changes nothing, so neither sets it.
+        If Asc(e.KeyChar) = 8 And Me.SelectionLength < 2 And Me.SelectionStart + Me.SelectionLength > 0 Then delkey = True Else delkey = False
     End Sub
 
     Public Property Value() As Decimal
