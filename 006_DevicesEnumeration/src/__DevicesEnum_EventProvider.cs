@@ -86,7 +86,7 @@ namespace DevicesEnumeration {
         public void remove_DeviceIsRemoved(__DevicesEnum_DeviceIsRemovedEventHandler eventHandler) {
             System.Threading.Monitor.Enter(this);
             try {
-                int eventCount = m_aEventSinkHelpers.Count;
+                int eventCount = ((m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count);
                 int index = 0;
                 if ((index < eventCount)) {
                     do {
@@ -152,7 +152,7 @@ namespace DevicesEnumeration {
         public void remove_DeviceIsArrived(__DevicesEnum_DeviceIsArrivedEventHandler eventHandler) {
             System.Threading.Monitor.Enter(this);
             try {
-                int eventCount = m_aEventSinkHelpers.Count;
+                int eventCount = ((m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count);
                 int index = 0;
                 if ((index < eventCount)) {
                     do {
@@ -207,7 +207,7 @@ namespace DevicesEnumeration {
         public void remove_DevicesHaveChanged(__DevicesEnum_DevicesHaveChangedEventHandler eventHandler) {
             System.Threading.Monitor.Enter(this);
             try {
-                int eventCount = m_aEventSinkHelpers.Count;
+                int eventCount = ((m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count);
                 int index = 0;
                 if ((index < eventCount)) {
                     do {

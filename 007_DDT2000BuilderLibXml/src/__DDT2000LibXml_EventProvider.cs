@@ -73,7 +73,7 @@ namespace DDT2000BuilderLibXml
             Monitor.Enter(this);
             try
             {
-                int Count = m_aEventSinkHelpers.Count;
+                int Count = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 int i = 0;
                 if (0 < Count)
                 {
