@@ -1,7 +1,7 @@
 Option Explicit On
 
 ''' <summary>
-''' Maps each request's decoded SentBytes value to that request's XML node.
+''' Maps the decoded SentBytes value of each request whose value fits a CAN id to that request's XML node.
 ''' </summary>
 Public Class CANMessageSet
 	Dim h As New Hashtable
@@ -15,7 +15,9 @@ Public Class CANMessageSet
 		While it.MoveNext
 			Dim n As System.Xml.XPath.XPathNavigator = it.Current
 			Dim sb As String = CStr(n.Evaluate("string(*[local-name()='Sent']/*[local-name()='SentBytes']/text())"))
-            ' SentBytes is read as hexadecimal, e.g. "1A2B" gives 6699.
+            ' SentBytes is read as hexadecimal, e.g. "1A2B" gives 6699. More than eight digits
+            ' would overflow the Integer key and can be no CAN id, so such a request is not added.
+            If Len(sb) > 8 Then Continue While
             Dim bytes As Integer = CInt(Val("&H" + sb))
             Dim reqName As String = CStr(n.Evaluate("string(@Name)"))
             ' Hashtable.Add throws on a duplicate key, so two requests with the same sent bytes

@@ -153,14 +153,14 @@ Public Class NumericDataFormat
         ' Big endian takes the first byte as most significant, little endian the last.
         Select Case Endian
             Case EndianMode.Big
-                For i = 0 To (BitCount - 1) >> 3
+                For i = 0 To (BitOffset + BitCount - 1) >> 3
                     n = (n << 8) + b(ByteOffset + i)
                 Next
                 ' -BitCount - BitOffset And 7 counts the unused low bits after the field, e.g. 12
                 ' bits at offset 0 shift by 4.
                 Shift = -BitCount - BitOffset
             Case EndianMode.Little
-                For i = (BitCount - 1) >> 3 To 0 Step -1
+                For i = (BitOffset + BitCount - 1) >> 3 To 0 Step -1
                     n = (n << 8) + b(ByteOffset + i)
                 Next
                 Shift = BitOffset
@@ -190,7 +190,7 @@ Public Class NumericDataFormat
 
     Public Overrides WriteOnly Property Mask(ByVal b() As Byte) As Boolean
         Set(ByVal v As Boolean)
-            Dim L As Integer = CInt((BitCount + 7) >> 3)
+            Dim L As Integer = CInt((BitOffset + BitCount + 7) >> 3)
             If v Then
                 For i As Integer = ByteOffset To ByteOffset + L - 1
                     b(i) = &HFF

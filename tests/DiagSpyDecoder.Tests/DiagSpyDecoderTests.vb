@@ -116,6 +116,12 @@ Public Class DataFormatTests
     End Sub
 
     <Fact>
+    Public Sub FieldAcrossAByteBoundaryReadsBothBytes()
+        Assert.Equal(&HBC, New NumericDataFormat(4, 8, EndianMode.Big).ToInt(b))
+        Assert.Equal(&HDA, New NumericDataFormat(4, 8).ToInt(b))
+    End Sub
+
+    <Fact>
     Public Sub SignedValueIsSignExtended()
         Assert.Equal(-16, New NumericDataFormat(16, 8, EndianMode.Little, True).ToInt(b))
         Assert.Equal(240, New NumericDataFormat(16, 8).ToInt(b))
@@ -164,5 +170,18 @@ Public Class BufferDescriptionTests
         Assert.Equal("Low", bd("Fan").Text(r))
         Assert.Equal("A0", bd("Code").Text(r))
         Assert.Equal("ABC", bd("Supplier").Text(r))
+    End Sub
+End Class
+
+Public Class CANMessageSetTests
+    <Fact>
+    Public Sub RequestLongerThanACanIdDoesNotStopTheSet()
+        Dim nav = New XPathDocument(New StringReader("<Target Name='BODY'><Requests>" &
+            "<Request Name='Wheel'><Sent><SentBytes>3B0</SentBytes></Sent></Request>" &
+            "<Request Name='Command'><Sent><SentBytes>2E01020304050607</SentBytes></Sent></Request></Requests></Target>")).CreateNavigator
+        nav.MoveToFirstChild()
+        Dim s As New CANMessageSet(nav)
+        Assert.Equal("BODY", s.Name)
+        Assert.Equal("Wheel", s.Item(&H3B0).GetAttribute("Name", ""))
     End Sub
 End Class
