@@ -66,6 +66,9 @@ Public Class Form1
     Private listViewRawSortOrder As Boolean
     Private listViewDecodeSortCol As Integer
     Private listViewDecodeSortOrder As Boolean
+    ' True while the raw list holds the frames of a plain CAN message, whose rows
+    ' MessagetSetRowHandler decodes.
+    Private RawRowsAreMessageSet As Boolean
 
     Private Function OpenXmlReader(ByVal url As String) As XmlTextReader
         Dim reader As New XmlTextReader(url)
@@ -982,6 +985,7 @@ Public Class Form1
         ' twice per selection.
         RemoveHandler ListViewRaw.SelectedIndexChanged, AddressOf DiagnosticRowHandler
         RemoveHandler ListViewRaw.SelectedIndexChanged, AddressOf MessagetSetRowHandler
+        Me.RawRowsAreMessageSet = False
         Me.ListViewRaw.BeginUpdate()
         Me.ListViewRaw.Items.Clear()
         Me.ListViewRaw.Refresh()
@@ -1453,6 +1457,7 @@ Public Class Form1
                         End If
                     Else
                         AddHandler Me.ListViewRaw.SelectedIndexChanged, AddressOf MessagetSetRowHandler
+                        Me.RawRowsAreMessageSet = True
                         Dim ebf As BufferDescription
                         ebf = Me.SetCANDataFormat(j) 'Use name of canmessage as frame
                         itemIndex = 0
@@ -1507,13 +1512,15 @@ Public Class Form1
             Select Case e.KeyCode
                 Case Keys.A
                     Me.ListViewRaw.BeginUpdate()
-                    RemoveHandler ListViewRaw.SelectedIndexChanged, AddressOf DiagnosticRowHandler
-                    ' The handler is detached while selecting all, so the decoder does not run
-                    ' once per row. DiagnosticRowHandler is attached again afterwards.
+                    Dim rowHandler As EventHandler = AddressOf DiagnosticRowHandler
+                    If Me.RawRowsAreMessageSet Then rowHandler = AddressOf MessagetSetRowHandler
+                    RemoveHandler ListViewRaw.SelectedIndexChanged, rowHandler
+                    ' The row handler is detached while selecting all, so the decoder does not run
+                    ' once per row. The same handler is attached again afterwards.
                     For Each s As ListViewItem In Me.ListViewRaw.Items
                         s.Selected = True
                     Next
-                    AddHandler ListViewRaw.SelectedIndexChanged, AddressOf DiagnosticRowHandler
+                    AddHandler ListViewRaw.SelectedIndexChanged, rowHandler
                     Me.ListViewRaw.EndUpdate()
 
                 Case Keys.C
@@ -1531,7 +1538,7 @@ Public Class Form1
 
                     linecount = 1
                     For Each elem In Me.ListViewRaw.SelectedItems
-                        ReDim header(elem.SubItems.Count)
+                        ReDim header(elem.SubItems.Count - 1)
                         header(0) = elem.Text
                         For i = 1 To elem.SubItems.Count - 1
                             header(i) = elem.SubItems.Item(i).Text

@@ -185,3 +185,36 @@ Public Class CANMessageSetTests
         Assert.Equal("Wheel", s.Item(&H3B0).GetAttribute("Name", ""))
     End Sub
 End Class
+
+''' <summary>
+''' Form1 on a plain CAN id whose message set is picked in the database, driven through its lists.
+''' The trace goes in as the open dialog would put it, since that dialog waits for a user.
+''' </summary>
+Public Class Form1Tests
+    <Fact>
+    Public Sub SelectAllKeepsTheMessageDecoderOfAPlainCanId()
+        Dim file = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        IO.File.WriteAllText(file, "<xml><Target xmlns='http://www-diag.jalberex.com/2002/ECU' Name='BODY'><Requests Endian='Big'>" &
+            "<Request Name='Wheel'><Sent><SentBytes>3B0</SentBytes></Sent><Received><DataItem Name='Speed' FirstByte='1'/></Received></Request>" &
+            "</Requests><Datas><Data Name='Speed'><Bits count='8'><Scaled/></Bits></Data></Datas></Target></xml>")
+        Dim trace = "<?CANBaudRate 500000?><s><r i='944'><t>5</t><d>0123</d></r><r i='944'><t>12</t><d>4567</d></r></s>"
+        Dim priv = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Using f As New Form1
+            f.Show()
+            Application.DoEvents()
+            GetType(Form1).GetField("tr", priv).SetValue(f, New DiagSpyTrace(New MemoryStream(Text.Encoding.UTF8.GetBytes(trace))))
+            Dim ids = CType(f.Controls.Find("ListView1", True)(0), ListView)
+            ids.Items.Add(New ListViewItem({"944", "03B0", "0.005", "0.012", "2", "", "", ""}))
+            GetType(Form1).GetMethod("D2kDatabaseSelector1_EcuSelected", priv).Invoke(f, {"BODY", New Uri(file), 0L, "Body"})
+            IO.File.Delete(file)
+            ids.Items(0).Selected = True
+            Dim raw = CType(f.Controls.Find("ListViewRaw", True)(0), ListView)
+            Dim decode = CType(f.Controls.Find("ListViewDecode", True)(0), ListView)
+            Assert.Equal(2, raw.Items.Count)
+            GetType(Control).GetMethod("OnKeyUp", priv).Invoke(raw, {New KeyEventArgs(Keys.Control Or Keys.A)})
+            Assert.Equal(2, raw.SelectedItems.Count)
+            raw.Items(0).Selected = False
+            Assert.Equal("69", decode.Items(0).SubItems(1).Text)
+        End Using
+    End Sub
+End Class
