@@ -395,7 +395,9 @@ Public Class Form1
             Me.Refresh()
             Cursor = Cursors.WaitCursor
 
-            Dim xt As New XPathDocument(Me.OpenXmlReader(Me.D2kDatabaseSelector1.CurrentProjectAddressing.ToString()))
+            Dim xr As XmlTextReader = Me.OpenXmlReader(Me.D2kDatabaseSelector1.CurrentProjectAddressing.ToString())
+            Dim xt As New XPathDocument(xr)
+            xr.Close()
             Dim xpn As XPathNavigator = xt.CreateNavigator
 
             Dim xs As String = "/*[local-name()='Functions']/*[local-name()='Function']"
@@ -927,7 +929,9 @@ Public Class Form1
             'We are dealing with CAN frames
             'decode and get result
 
-            Dim xt As New XPathDocument(Me.OpenXmlReader(ecuHref.ToString())) 'Charge le fichier contenant tous les messages
+            Dim xr As XmlTextReader = Me.OpenXmlReader(ecuHref.ToString())
+            Dim xt As New XPathDocument(xr) 'Charge le fichier contenant tous les messages
+            xr.Close()
             Dim xpn As XPathNavigator = xt.CreateNavigator 'récupère la racine du fichier
 
             Dim ecuEntry As XPath.XPathNodeIterator
@@ -947,7 +951,9 @@ Public Class Form1
 
             'we are dealing with diagnostic Request
             'Add or Update target for Address
-            Dim xt As New XPathDocument(Me.OpenXmlReader(ecuHref.ToString())) 'Charge le fichier contenant tous les messages
+            Dim xr As XmlTextReader = Me.OpenXmlReader(ecuHref.ToString())
+            Dim xt As New XPathDocument(xr) 'Charge le fichier contenant tous les messages
+            xr.Close()
             Dim xpn As XPathNavigator = xt.CreateNavigator 'récupère la racine du fichier
             Try
                 Dim ecuEntry As XPath.XPathNodeIterator
@@ -1136,7 +1142,9 @@ Public Class Form1
                                     Dim ecuHref As String
                                     ecuHref = Me.FindEcuHref(ecuId, buffer3)
                                     If Len(ecuHref) > 0 Then
-                                        Dim xp As New XPathDocument(Me.OpenXmlReader(ecuHref))
+                                        Dim xr As XmlTextReader = Me.OpenXmlReader(ecuHref)
+                                        Dim xp As New XPathDocument(xr)
+                                        xr.Close()
                                         Dim xpn As XPathNavigator = xp.CreateNavigator
                                         'Charge le fichier contenant tous les messages
                                         Dim ecuEntry As XPath.XPathNodeIterator
@@ -1290,7 +1298,9 @@ Public Class Form1
                                                 Dim ecuHref As String
                                                 ecuHref = Me.FindEcuHref(ecuId, buffer3)
                                                 If Len(ecuHref) > 0 Then
-                                                    Dim xp As New XPathDocument(Me.OpenXmlReader(ecuHref))
+                                                    Dim xr As XmlTextReader = Me.OpenXmlReader(ecuHref)
+                                                    Dim xp As New XPathDocument(xr)
+                                                    xr.Close()
 
                                                     'Charge le fichier contenant tous les messages
                                                     Dim ecuEntry As XPath.XPathNodeIterator
@@ -1417,7 +1427,9 @@ Public Class Form1
                                                         Dim ecuHref As String
                                                         ecuHref = Me.FindEcuHref(ecuId, buffer3)
                                                         If Len(ecuHref) > 0 Then
-                                                            Dim xp As New XPathDocument(Me.OpenXmlReader(ecuHref))
+                                                            Dim xr As XmlTextReader = Me.OpenXmlReader(ecuHref)
+                                                            Dim xp As New XPathDocument(xr)
+                                                            xr.Close()
 
                                                             'Charge le fichier contenant tous les messages
                                                             Dim ecuEntry As XPath.XPathNodeIterator
