@@ -43,9 +43,12 @@ Public Class DTCClass
                 Exit While
             End If
         End While
-        ' Renumbers the remaining records to 1..Count so the next addDtc key stays free.
-        For Each dtcData As datas In Me.DTCList.Values
-            newList.Add(key, dtcData)
+        ' Renumbers the remaining records to 1..Count in the order of their old keys, so the
+        ' next addDtc key stays free.
+        Dim oldKeys As New ArrayList(Me.DTCList.Keys)
+        oldKeys.Sort()
+        For Each oldKey As Integer In oldKeys
+            newList.Add(key, Me.DTCList(oldKey))
             key += 1
         Next
         Me.DTCList = newList
@@ -112,8 +115,8 @@ Public Class DTCClass
         Dim enumerator As IDictionaryEnumerator = Me.DTCList.GetEnumerator()
         enumerator.Reset()
         ' The first entry has no predecessor, so it can never be moved up. Matching starts
-        ' with the second entry.
-        enumerator.MoveNext()
+        ' with the second entry; an empty table moves nothing.
+        If Not enumerator.MoveNext() Then Return False
         Dim Key1 As Object = enumerator.Key
         Dim datas1 As datas = CType(enumerator.Value, datas)
         While enumerator.MoveNext()
@@ -199,16 +202,15 @@ Public Class DTCClass
                                 Dim index3 As Integer = 0
                                 Dim index4 As Integer = buffer.Length - 1
                                 For index5 As Integer = index3 To index4
-                                    ' Each byte's decimal string is read back as a number and
-                                    ' written in hex. For example, 26 becomes "1A" but 5
-                                    ' becomes "5", so the odd length is padded below.
-                                    str = str & Hex(CObj(buffer(index5).ToString()))
+                                    ' Each byte is written as two hex digits, for example 5
+                                    ' becomes "05" and 26 becomes "1A".
+                                    str = str & buffer(index5).ToString("X2")
                                 Next
                             End If
-                            If str.Length Mod 2 <> 0 Then
+                            If Not dataPositionItem2.data.Ascii And str.Length Mod 2 <> 0 Then
                                 str &= "0"
                             End If
-                            DTCList.findDataByName(dataPositionItem2.dataName).setText(str)
+                            If DTCList IsNot Nothing Then DTCList.findDataByName(dataPositionItem2.dataName).setText(str)
                             Me.DataListe.Add(New DataChange(dataPositionItem2.dataName, str))
                         End If
                     End If

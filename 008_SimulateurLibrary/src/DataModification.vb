@@ -115,9 +115,8 @@ Public Class DataModification
             End Try
             ' Below 8 bits, the hex box and the physical entry are disabled.
             If mvar_data.NumberBits >= 8 Then
-                ' Two hex digits per byte, for example 4 digits for 16 bits. CShort rounds, so 12
-                ' bits gives 1.5, rounded to 2 bytes, which is 4 digits.
-                HexBox1.MaxLength = CShort(mvar_data.NumberBits / 8) * 2
+                ' Two hex digits per started byte, for example 4 digits for 10, 12 or 16 bits.
+                HexBox1.MaxLength = CShort(Math.Ceiling(mvar_data.NumberBits / 8)) * 2
                 HexBox1.Value = CDec(mvar_data.getValue)
                 HexBox1.Enabled = True
                 NumericUpDown2.Enabled = True
@@ -307,7 +306,8 @@ Public Class DataModification
 
     Private Sub ListView5_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView5.Click
         Dim nItem As Integer
-        nItem = CType(ListView5.SelectedIndices(0), Integer)
+        nItem = -1
+        If ListView5.SelectedIndices.Count > 0 Then nItem = CType(ListView5.SelectedIndices(0), Integer)
         If nItem <> -1 Then
             mvar_data.setValue(Integer.Parse(ListView5.Items(nItem).SubItems(1).Text))
             Lbl_listval.Text = CType(ListView5.Items(nItem).Tag, data).getValue.ToString

@@ -7,10 +7,10 @@ Public Class ReqSpecTests
     Private Const Ecu As String = "<xml><Target xmlns='http://www-diag.jalberex.com/2002/ECU' Name='RS'><Requests Endian='Big'>" &
         "<Request Name='Ident'><Sent><SentBytes>2180</SentBytes></Sent><Received MinBytes='4'><ReplyBytes>6180</ReplyBytes><DataItem Name='Speed' FirstByte='3'/></Received></Request>" &
         "<Request Name='DTC'><Sent><SentBytes>17FF00</SentBytes></Sent><Received MinBytes='2'><DataItem Name='FirstDTC' FirstByte='3'/>" &
-        "<DataItem Name='TestFailed' FirstByte='5' BitOffset='7'/><DataItem Name='Confirmed' FirstByte='5' BitOffset='4'/></Received></Request>" &
+        "<DataItem Name='TestFailed' FirstByte='5' BitOffset='7'/><DataItem Name='Confirmed' FirstByte='5' BitOffset='4'/><DataItem Name='Raw' FirstByte='5'/></Received></Request>" &
         "</Requests><Datas><Data Name='Speed'><Bits count='16'/></Data><Data Name='FirstDTC'><Bits count='16'/></Data>" &
         "<Data Name='TestFailed'><Bits count='1'><List><Item Value='0' Text='No'/><Item Value='1' Text='Yes'/></List></Bits></Data>" &
-        "<Data Name='Confirmed'><Bits count='1'/></Data></Datas></Target></xml>"
+        "<Data Name='Confirmed'><Bits count='1'/></Data><Data Name='Raw'><Bytes count='1'/></Data></Datas></Target></xml>"
     Private ReadOnly dir As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
     Private ReadOnly f As Fonction
     Private ReadOnly m As New ReqSpec_module
@@ -76,6 +76,48 @@ Public Class ReqSpecTests
         Assert.Equal(expected(), Fonction.byteToString(r.getFixedAnswer(Nothing)))
         Click("ButtonRemove")
         Assert.Equal("5701" & before(0) & status(before(0)), Fonction.byteToString(r.getFixedAnswer(Nothing)))
+    End Sub
+
+    <Fact>
+    Public Sub RemovingADtcKeepsTheOthersInTheirOrder()
+        Dim r As Requete = f.Requetes.findRequestByName("DTC")
+        m.InitModule(r, f)
+        For Each v As Integer In {&H1111, &H2222, &H3333}
+            f.donnees.findDataByName("FirstDTC").setValue(v)
+            Click("ButtonAdd")
+        Next
+        Dim before As String() = Rows()
+        SelectRow("ListView1", before(1))
+        Click("ButtonRemove")
+        Assert.Equal(New String() {before(0), before(2)}, Rows)
+        Assert.Equal("5702" & before(0) & "00" & before(2) & "00", Fonction.byteToString(r.getFixedAnswer(Nothing)))
+    End Sub
+
+    <Fact>
+    Public Sub ListClickWithNothingSelectedKeepsTheValue()
+        m.InitModule(f.Requetes.findRequestByName("DTC"), f)
+        Click("ButtonAdd")
+        SelectRow("ListView1", "0000")
+        SelectRow("ListView2", "TestFailed")
+        Dim list As ListView = CType(C("ListView5"), ListView)
+        list.Items(1).Selected = True
+        Click("ListView5")
+        list.Items(1).Selected = False
+        Click("ListView5")
+        Assert.Equal(1, CType(CType(C("ListView1"), ListView).Items(0).Tag, datas).findDataByName("TestFailed").getValue)
+    End Sub
+
+    <Fact>
+    Public Sub StatusChangeStoresASharedRawDataAsTwoHexDigits()
+        Dim conf As New DTCClass(f.Requetes.findRequestByName("DTC"))
+        Dim record As New datas
+        record.add(CType(f.donnees.findDataByName("Raw").clone(), data))
+        Dim failed As data = f.donnees.findDataByName("TestFailed")
+        failed.setValue(1)
+        conf.udpateDtcDataPosition("TestFailed", failed, 5, 1, 7, record)
+        Assert.Equal("01", record.findDataByName("Raw").getText)
+        ' Without a record the same change stores nothing.
+        conf.udpateDtcDataPosition("TestFailed", failed, 5, 1, 7, Nothing)
     End Sub
 
     <Fact>
