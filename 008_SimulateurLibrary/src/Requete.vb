@@ -324,8 +324,9 @@ Public Class Requete
             Dim buff(UBound(AnswerByte)) As Byte
             AnswerByte.CopyTo(buff, 0)
             Answer.Add(buff)
+            Return True
         Catch ex As Exception
-            ' Errors go to a message box; the Boolean result is never set.
+            ' Errors go to a message box, and the result is False.
             MsgBox("Error Request Object : AddAnswer with object added: " & ex.Message)
         End Try
 
@@ -494,7 +495,8 @@ Public Class Requete
         If (StartOctet + bitByteIndex - 1) < FixedAnswer.Length Then
             For bitByteIndex = 0 To LocAnswer.Length - 1
                 ' StartOctet is 1-based. Mask bits of 1 keep the neighbouring bits of the old
-                ' answer, and the new bits are ORed in.
+                ' answer, and the new bits are ORed in. Bytes past the answer's end are not written.
+                If (StartOctet + bitByteIndex - 1) >= FixedAnswer.Length Then Exit For
                 finalValueByte = FixedAnswer(StartOctet + bitByteIndex - 1) And LocMask.mask(bitByteIndex)
                 finalValueByte = finalValueByte Or LocAnswer(bitByteIndex)
                 FixedAnswer(StartOctet + bitByteIndex - 1) = finalValueByte
@@ -686,7 +688,7 @@ Public Class Requete
                 Next
                 ''' Adjust data with space
                 If TotalByneeded > StringDef.Length Then
-                    For i = StringDef.Length To UBound(Numerofbyte) - 1
+                    For i = StringDef.Length To UBound(Numerofbyte)
                         Numerofbyte(i) = &H20
                     Next
                 End If
@@ -815,15 +817,13 @@ Public Class Requete
             LocalDataItems = mvar_ParamPos
             hashParamPos = New Hashtable
         End If
-        ' In the test below, And binds tighter than Or, so it has three alternatives. The first is
-        ' another parameter when a request is read. The second is another data item that starts
-        ' inside the changed bytes and ends at or after their first byte. The third, on its own,
-        ' is any item whose last byte lies before the end of the changed bytes.
+        ' When a request is read, every parameter is read from it. Otherwise another data item is
+        ' read back when it starts inside the changed bytes or ends inside them.
         For Each itm As DataPositionItem In LocalDataItems
             ' This part update data with data not in Dataname
-            If LocalDataItems Is mvar_ParamPos And Not (itm.dataName = Dataname) Or Not itm.dataName = Dataname And itm.StartOctet >= dfirstbyte _
-            And itm.StartOctet < dfirstbyte + byteCount(dlen, doffset) And (itm.StartOctet + byteCount(itm.data.NumberBits, itm.StartBit) - 1 >= _
-            dfirstbyte) Or ((itm.StartOctet + byteCount(itm.data.NumberBits, itm.StartBit)) - 1 < dfirstbyte + byteCount(dlen, doffset)) Then
+            If LocalDataItems Is mvar_ParamPos Or Not itm.dataName = Dataname And (itm.StartOctet >= dfirstbyte _
+            And itm.StartOctet < dfirstbyte + byteCount(dlen, doffset) Or (itm.StartOctet + byteCount(itm.data.NumberBits, itm.StartBit) - 1 >= _
+            dfirstbyte) And ((itm.StartOctet + byteCount(itm.data.NumberBits, itm.StartBit)) - 1 < dfirstbyte + byteCount(dlen, doffset))) Then
                 '' recupérer les bytes
                 ''' A la recherche des bytes à ne pas affecter
                 ReDim Octet_byte(byteCount(itm.data.NumberBits, itm.StartBit) - 1)
@@ -945,6 +945,8 @@ Public Class Requete
                 End If
             Catch ex As Exception
                 Fonction.WriteTextToFile("Error in Dataname not find " & itm.dataName, "-..@.0-#", True)
+                ' The item's bytes are left as they are.
+                Continue For
 
             End Try
             byteanswer = DataValuefromBitArray(BitArrayValue, startbit, LittleEndian, Numberbits)
