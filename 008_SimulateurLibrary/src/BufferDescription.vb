@@ -42,8 +42,8 @@ Public Class DataFormat
         End Get
         Set(ByVal Value As String)
             Dim SB As New System.Text.StringBuilder(Value.Length)
-            SB.Insert(0, Value, Value.Length)
-            Hexadecimal.ToHex(SB, 0, b, 0, SB.Length)
+            SB.Insert(0, Value)
+            Hexadecimal.FromHex(b, ByteOffset, SB.ToString, 0, SB.Length \ 2)
         End Set
     End Property
 
@@ -98,8 +98,10 @@ Public Class AsciiDataFormat
         End Get
         Set(ByVal Value As String)
             Dim SB As New System.Text.StringBuilder(Value.Length)
-            SB.Insert(0, Value, Value.Length)
-            Hexadecimal.ToHex(SB, 0, b, 0, SB.Length)
+            SB.Insert(0, Value)
+            For i As Integer = 0 To SB.Length - 1
+                b(ByteOffset + i) = CByte(Asc(SB.Chars(i)))
+            Next
         End Set
     End Property
 
@@ -148,9 +150,9 @@ Public Class NumericDataFormat
         Select Case Endian
             Case EndianMode.Big
                 ' Bytes are read first-to-last with the first one most significant. The
-                ' accumulated value must fit a 32-bit Integer.
+                ' accumulated value keeps its low 32 bits.
                 For ByteIndex = 0 To (BEndPos - 1) \ 8
-                    dx = (256 * dx) + b(ByteOffset + ByteIndex)
+                    dx = (dx << 8) + b(ByteOffset + ByteIndex)
                 Next
                 ' For Big, Shift And 7 equals the count of unused low bits in the last byte,
                 ' so BitOffset counts from the most significant bit. For example, 4 bits at
@@ -159,17 +161,17 @@ Public Class NumericDataFormat
             Case EndianMode.Little
                 ' Bytes are read last-to-first, so the first byte ends up least significant.
                 For ByteIndex = (BEndPos - 1) \ 8 To 0 Step -1
-                    dx = (256 * dx) + b(ByteOffset + ByteIndex)
+                    dx = (dx << 8) + b(ByteOffset + ByteIndex)
                 Next
                 ' For Little, BitOffset counts from the least significant bit of the first
                 ' byte and is already below 8.
                 Shift = BitOffset
         End Select
         dx = dx >> (Shift And 7)
-        ' UMask has every bit above the field set, so -UMask is the field's sign bit. If that
-        ' bit is set, OR-ing with UMask sign-extends. For example, 8 signed bits holding 200
-        ' give 200 Or -128 = -56.
-        If Signed AndAlso (dx And (-UMask)) <> 0 Then Return dx Or UMask
+        ' UMask has every bit above the field set, so its lowest set bit, UMask Xor (UMask << 1),
+        ' is the field's sign bit. If that bit is set, OR-ing with UMask sign-extends. For
+        ' example, 8 signed bits holding 200 give 200 Or -128 = -56.
+        If Signed AndAlso (dx And (UMask Xor (UMask << 1))) <> 0 Then Return dx Or UMask
         Return dx And (Not UMask)
     End Function
 
@@ -189,10 +191,10 @@ Public Class NumericDataFormat
             ' example, 8 signed bits give UMask = -128.
             For i = 0 To numBits - 2 : UMask += UMask : Next
         Else
-            ' Starting from -1, each doubling shifts in a zero, leaving UMask = -1 shifted
-            ' left by numBits. For example, 8 unsigned bits give -256, and Not UMask = 255
-            ' keeps the field.
-            For i = 0 To numBits - 1 : UMask += UMask : Next
+            ' Starting from -1, each shift brings in a zero, leaving UMask = -1 shifted
+            ' left by numBits (0 for 32 bits). For example, 8 unsigned bits give -256, and
+            ' Not UMask = 255 keeps the field.
+            For i = 0 To numBits - 1 : UMask <<= 1 : Next
         End If
     End Sub
 
