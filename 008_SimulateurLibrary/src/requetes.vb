@@ -11,7 +11,7 @@ Public Class Requetes
         ' A request already present is not added again; only the answer list from r is copied.
         If (CollRequete.Contains(r)) Then
             iMaskIndex = CollRequete.IndexOf(r)
-            Dim m As Requete = CollRequeteMask(iMaskIndex)
+            Dim m As Requete = CollRequete(iMaskIndex)
             m.setListAnswer(r.getListAnswer)
             Exit Sub
         End If
@@ -41,9 +41,10 @@ Public Class Requetes
 
     Sub remove(ByVal a As Byte)
         Try
-            CollRequete.Remove(a)
-            CollRequeteMask.Remove(a)
-            CollRequeteWithoutMask.Remove(a)
+            Dim r As Requete = CollRequete(a)
+            CollRequete.Remove(r)
+            CollRequeteMask.Remove(r)
+            CollRequeteWithoutMask.Remove(r)
         Catch
         End Try
     End Sub

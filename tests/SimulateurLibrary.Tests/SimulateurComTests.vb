@@ -20,3 +20,32 @@ Public Class DataFormatWriteTests
         Assert.Equal(&H4030201, New NumericDataFormat(0, 32, EndianMode.Little, True).ToInt(n))
     End Sub
 End Class
+
+Public Class RequetesTests
+    Private Const Ecu As String = "<xml><Target xmlns='http://www-diag.jalberex.com/2002/ECU' Name='RQ'><Requests Endian='Big'>" &
+        "<Request Name='Ident'><Sent><SentBytes>2180</SentBytes></Sent><Received MinBytes='2'><ReplyBytes>6180</ReplyBytes></Received></Request>" &
+        "<Request Name='Write'><Sent><SentBytes>3B0100</SentBytes><DataItem Name='Speed' FirstByte='3'/></Sent><Received MinBytes='2'><ReplyBytes>7B01</ReplyBytes></Received></Request>" &
+        "<Request Name='Values'><Sent><SentBytes>2101</SentBytes></Sent><Received MinBytes='3'><ReplyBytes>6101</ReplyBytes><DataItem Name='Speed' FirstByte='3'/></Received></Request>" &
+        "</Requests><Datas><Data Name='Speed'><Bits/></Data></Datas></Target></xml>"
+
+    <Fact>
+    Public Sub RequestAddedAgainOrRemovedByPositionKeepsTheLists()
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "RequetesTests_ecu.xml")
+        IO.File.WriteAllText(file, Ecu)
+        Dim rs As Requetes = New Fonction(file, &H7E0, &H7E8).Requetes
+        Dim values As Requete = rs.findRequestByName("Values")
+        Dim write As Requete = rs.findRequestByName("Write")
+        Dim answers As ArrayList = write.getListAnswer
+        ' Values, third of all requests, is the second unmasked one; Write is the only masked one.
+        rs.add(values)
+        Assert.Same(answers, write.getListAnswer)
+        Assert.Equal(3, rs.CollRequete.Count)
+        rs.add(write)
+        Assert.Same(answers, write.getListAnswer)
+        ' Removed by its position, the first request leaves every list.
+        rs.remove(CByte(0))
+        Assert.Equal({"Write", "Values"}, rs.CollRequete.Cast(Of Requete).Select(Function(r) r.Nom))
+        Assert.Equal({"Values"}, rs.CollRequeteWithoutMask.Cast(Of Requete).Select(Function(r) r.Nom))
+        Assert.Equal({"Write"}, rs.CollRequeteMask.Cast(Of Requete).Select(Function(r) r.Nom))
+    End Sub
+End Class
