@@ -35,6 +35,7 @@ Public Class SimulateurCom
         Dim Snlist As New ArrayList
         Dim Tempelt As IXMLDOMNode
         Dim DDoc As New DOMDocument
+        Dim dataElement As IXMLDOMNode
 
         DDoc.loadXML(DeviceUsb.DevicesList)
         dataElement = DDoc.selectSingleNode("/dl/d")
@@ -114,6 +115,7 @@ Public Class SimulateurCom
             DiagXml.Interface.ExecXml(XmlText)
         Catch ex As Exception
             MsgBox("Can Init don't work" & vbCrLf & ex.Message, MsgBoxStyle.Critical, "Can Baudrate init Error")
+            FinalizeCan()
             Exit Sub
         End Try
 
@@ -136,7 +138,7 @@ Public Class SimulateurCom
                     DiagXml.Interface.ExecXml(domDoc)
                 Catch ex As Exception
                     stopping = True
-                    Exit Sub
+                    Exit Do
                 End Try
 
                 If Me.CheckBox1.Checked Then Me.TextBox1.Text &= vbCrLf & domDoc.xml
@@ -189,7 +191,13 @@ Public Class SimulateurCom
                             End Try
                         End If
                         If Not service34inProgress Then Pere.TextBox3.Text &= vbCrLf & askRequestSav
-                        DiagXml.Interface.ExecXml(domdoc2)
+                        Try
+                            DiagXml.Interface.ExecXml(domdoc2)
+                        Catch
+                            ' An answer the board cannot send is dropped like one that cannot be built.
+                            dataElement = Nothing
+                            Continue Do
+                        End Try
                         If Me.CheckBox1.Checked Then Me.TextBox1.Text &= vbCrLf & "return : " & domdoc2.xml
                         ' A reply element carrying ErrorRcvCmp means the send did not complete
                         ' normally.
@@ -209,7 +217,12 @@ Public Class SimulateurCom
                                     domdoc2 = New FreeThreadedDOMDocument
                                     domdoc2.appendChild(Pere.fonc.getReponse(askRequestSav, DiagXml, True).documentElement.cloneNode(True))
                                     If Me.CheckBox1.Checked Then Me.TextBox1.Text &= vbCrLf & "send : " & domdoc2.xml
-                                    DiagXml.Interface.ExecXml(domdoc2)
+                                    Try
+                                        DiagXml.Interface.ExecXml(domdoc2)
+                                    Catch
+                                        dataElement = Nothing
+                                        Continue Do
+                                    End Try
                                     dataElement = domdoc2.selectSingleNode("/can/x/r[@n = 's']/d")
                                 ElseIf (errcode.Substring(0, 1).ToString <> "0" And errcode.Substring(0, 1).ToString <> "1") Then
                                     dataElement = Nothing
@@ -249,6 +262,7 @@ Public Class SimulateurCom
             DiagXml.Interface.BoardName = ""
         End If
         DiagXml = Nothing
+        MyBase.DestroyHandle()
     End Sub
     ' evenement qui efface ou pas le log ecran 
     Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged
@@ -314,11 +328,10 @@ Public Class SimulateurCom
         RaiseEvent UsbDeviceChanged(getUsbDeviceList())
     End Sub
     Private Sub DeviceUsb_DeviceIsRemoved(ByVal SN As String, ByVal Path As String) Handles DeviceUsb.DeviceIsRemoved
-        ' Removing the board in use stops the simulation. Removing any other board only refreshes
-        ' the list.
+        ' Removing the board in use stops the simulation, whose loop then releases it. Removing any
+        ' other board only refreshes the list.
         If SN = InterfaceId Then
             stopSimulation()
-            DiagXml = Nothing
         End If
         RaiseEvent UsbDeviceChanged(getUsbDeviceList())
     End Sub
@@ -326,6 +339,7 @@ Public Class SimulateurCom
         Dim regkey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\\VB and VBA Program Settings\\DDT\\Hardware", False)
         If Not (regkey Is Nothing) Then
             Dim InstanceName As String = regkey.GetValue("InstanceName", "")
+            regkey.Close()
             If InstanceName = val Then
                 Return True
             End If
