@@ -395,6 +395,7 @@ Public Class Form1
                         Ihm12.Visible = True
                         MsgBox("This Archive seems invalide", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Check please")
                         zipIS.Close()
+                        Exit Do
                     End If
 
                 Loop
@@ -404,6 +405,10 @@ Public Class Form1
 
             Catch ex As Exception
 
+                If Not IsNothing(zipIS) Then zipIS.Close()
+                Importgroup.Visible = False
+                Ihm12.Visible = True
+                MsgBox("This Archive seems invalide", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Check please")
 
             End Try
 
@@ -445,7 +450,7 @@ Public Class Form1
 
         Dim tDirectory As String
         Dim sPath As String
-        Dim SW As StreamWriter
+        Dim SW As FileStream
         Dim DestinationRep As String
         Dim parcoursObjEnt As Zip.ZipEntry
         Dim parcoursZIPinterne As Zip.ZipInputStream
@@ -486,8 +491,9 @@ Public Class Form1
                 End If
 
             Loop
-            ' ZipInputStream only reads forward, so the archive is opened again for the second
-            ' pass.
+            ' ZipInputStream only reads forward, so the archive is closed and opened again for the
+            ' second pass.
+            parcoursZIPinterne.Close()
             parcoursZIPinterne = New Zip.ZipInputStream(File.OpenRead(ImportDialog1.FileName))
 
             'On extrait les files
@@ -515,26 +521,31 @@ Public Class Form1
 
 
                 'Writing the file
-                SW = New StreamWriter(sPath)
-                Do
-                    ' Read returns 0 at the end of the current entry, not the end of the archive.
-                    nToRead = parcoursZIPinterne.Read(Buffer, 0, Buffer.Length)
+                SW = File.Create(sPath)
+                Try
+                    Do
+                        ' Read returns 0 at the end of the current entry, not the end of the archive.
+                        nToRead = parcoursZIPinterne.Read(Buffer, 0, Buffer.Length)
 
-                    If nToRead <= 0 Then
-                        Exit Do
-                    End If
-                    ' Each chunk is decoded as ASCII, so bytes above 127 become '?'. StreamWriter
-                    ' then writes UTF-8, so only plain ASCII content comes through byte for byte.
-                    SW.Write(New System.Text.ASCIIEncoding().GetString(Buffer, 0, nToRead))
-                Loop
-                SW.Close()
+                        If nToRead <= 0 Then
+                            Exit Do
+                        End If
+                        ' The bytes are written as read, so every file comes through byte for byte.
+                        SW.Write(Buffer, 0, nToRead)
+                    Loop
+                Finally
+                    SW.Close()
+                End Try
 
             Loop
 
         Catch ex As Exception
             Importgroup.Visible = False
             Ihm12.Visible = True
+            MsgBox("Import failed : " & ex.Message, MsgBoxStyle.Critical, "Error")
             Exit Sub
+        Finally
+            If Not IsNothing(parcoursZIPinterne) Then parcoursZIPinterne.Close()
         End Try
 
         MsgBox("Import done sucessfully", MsgBoxStyle.ApplicationModal + MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Ready to load project")
