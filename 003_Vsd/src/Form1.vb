@@ -295,43 +295,27 @@ Public Class Form1
             Exit Sub
         End Try
 
-        'récupération du path d'export
-        Dim objZip As New Zip.ZipOutputStream(File.Create(TextBox1.Text))
+        Dim objZip As Zip.ZipOutputStream
+        Dim fs As FileStream
 
-        objZip.SetLevel(6) ' 0-9, 9 being the highest level of compression
+        Try
+            'récupération du path d'export
+            objZip = New Zip.ZipOutputStream(File.Create(TextBox1.Text))
 
-        'Cree le project file *.sim
-        Dim fs As FileStream = File.OpenRead(ProjectDialog1.FileName)
+            objZip.SetLevel(6) ' 0-9, 9 being the highest level of compression
 
-        ' The upper bound is Length - 1, so the array length equals the file size. An empty file
-        ' gives bound -1, which is a zero-length array.
-        Dim bytebuffer(fs.Length - 1) As Byte
-        fs.Read(bytebuffer, 0, bytebuffer.Length)
-        Dim objZipEnter As New Zip.ZipEntry(ProjectDialog1.FileName)
+            'Cree le project file *.sim
+            fs = File.OpenRead(ProjectDialog1.FileName)
 
-        objZipEnter.DateTime = DateTime.Now
-        ' Size and CRC are set before PutNextEntry so the entry header carries them. crc.Reset is
-        ' needed because one Crc32 is reused for every entry.
-        objZipEnter.Size = fs.Length
-        fs.Close()
-        crc.Reset()
-        crc.Update(bytebuffer)
-        objZipEnter.Crc = crc.Value
-        objZip.PutNextEntry(objZipEnter)
-        objZip.Write(bytebuffer, 0, bytebuffer.Length)
-
-
-        ' GetFiles lists only the top level of the project folder, so sub-folders are not
-        ' exported.
-        For Each FicheFichier As String In TousFichier
-
-            fs = File.OpenRead(FicheFichier)
-            ' CType to Int32 overflows for files larger than Int32.MaxValue bytes.
-            ReDim bytebuffer(CType(fs.Length - 1, Int32))
+            ' The upper bound is Length - 1, so the array length equals the file size. An empty file
+            ' gives bound -1, which is a zero-length array.
+            Dim bytebuffer(fs.Length - 1) As Byte
             fs.Read(bytebuffer, 0, bytebuffer.Length)
-            objZipEnter = New Zip.ZipEntry(FicheFichier)
+            Dim objZipEnter As New Zip.ZipEntry(ProjectDialog1.FileName)
 
             objZipEnter.DateTime = DateTime.Now
+            ' Size and CRC are set before PutNextEntry so the entry header carries them. crc.Reset is
+            ' needed because one Crc32 is reused for every entry.
             objZipEnter.Size = fs.Length
             fs.Close()
             crc.Reset()
@@ -339,10 +323,41 @@ Public Class Form1
             objZipEnter.Crc = crc.Value
             objZip.PutNextEntry(objZipEnter)
             objZip.Write(bytebuffer, 0, bytebuffer.Length)
-        Next
 
-        objZip.Finish()
-        objZip.Close()
+
+            ' GetFiles lists only the top level of the project folder, so sub-folders are not
+            ' exported.
+            For Each FicheFichier As String In TousFichier
+
+                fs = File.OpenRead(FicheFichier)
+                ' CType to Int32 overflows for files larger than Int32.MaxValue bytes.
+                ReDim bytebuffer(CType(fs.Length - 1, Int32))
+                fs.Read(bytebuffer, 0, bytebuffer.Length)
+                objZipEnter = New Zip.ZipEntry(FicheFichier)
+
+                objZipEnter.DateTime = DateTime.Now
+                objZipEnter.Size = fs.Length
+                fs.Close()
+                crc.Reset()
+                crc.Update(bytebuffer)
+                objZipEnter.Crc = crc.Value
+                objZip.PutNextEntry(objZipEnter)
+                objZip.Write(bytebuffer, 0, bytebuffer.Length)
+            Next
+
+            objZip.Finish()
+            objZip.Close()
+        Catch ex As Exception
+            ' An unreadable project file or an invalid destination: what is open is closed and the
+            ' unfinished archive removed.
+            If Not IsNothing(fs) Then fs.Close()
+            If Not IsNothing(objZip) Then
+                objZip.Close()
+                File.Delete(TextBox1.Text)
+            End If
+            MsgBox("Export failed : " & ex.Message, MsgBoxStyle.Critical, "Error")
+            Exit Sub
+        End Try
         MessageBox.Show("Export complete")
 
         Ihm12.Visible = True
