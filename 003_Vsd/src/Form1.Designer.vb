@@ -234,7 +234,7 @@ Partial Class Form1
         '
         'ProjectDialog1
         '
-        Me.ProjectDialog1.Filter = """Xml project|*.xml|All File|*.*"""
+        Me.ProjectDialog1.Filter = "Xml project|*.xml|All File|*.*"
         Me.ProjectDialog1.Title = "Select Project File :"
         '
         'GroupBox1
@@ -323,7 +323,7 @@ Partial Class Form1
         Me.SaveFileDialog1.AddExtension = False
         Me.SaveFileDialog1.DefaultExt = "sim"
         Me.SaveFileDialog1.FileName = ".sim"
-        Me.SaveFileDialog1.Filter = """Simulator Project|*.sim"""
+        Me.SaveFileDialog1.Filter = "Simulator Project|*.sim"
         Me.SaveFileDialog1.Title = "Set destination file :"
         '
         'Importgroup
