@@ -328,10 +328,11 @@ Public Class SimulateurCom
         RaiseEvent UsbDeviceChanged(getUsbDeviceList())
     End Sub
     Private Sub DeviceUsb_DeviceIsRemoved(ByVal SN As String, ByVal Path As String) Handles DeviceUsb.DeviceIsRemoved
-        ' Removing the board in use stops the simulation, whose loop then releases it. Removing any
-        ' other board only refreshes the list.
+        ' Removing the board in use stops the simulation; a running loop releases the board itself
+        ' when it ends. Removing any other board only refreshes the list.
         If SN = InterfaceId Then
             stopSimulation()
+            If Simu_tache Is Nothing OrElse Not Simu_tache.IsAlive Then DiagXml = Nothing
         End If
         RaiseEvent UsbDeviceChanged(getUsbDeviceList())
     End Sub
