@@ -82,7 +82,7 @@ Partial Public Class displayDatabase
 
     Public Property projectCode() As String
         Get
-            Return IIf(CurrentProject Is Nothing, "", CurrentProject.Code)
+            Return If(CurrentProject Is Nothing, "", CurrentProject.Code)
         End Get
         Set(ByVal value As String)
 
@@ -91,7 +91,7 @@ Partial Public Class displayDatabase
 
     Public Property projectName() As String
         Get
-            Return IIf(CurrentProject Is Nothing, "", CurrentProject.Name)
+            Return If(CurrentProject Is Nothing, "", CurrentProject.Name)
         End Get
         Set(ByVal value As String)
 
@@ -100,7 +100,7 @@ Partial Public Class displayDatabase
 
     Public ReadOnly Property projectPicture() As Uri
         Get
-            Return IIf(CurrentProject Is Nothing, Nothing, CurrentProject.PictureUrl)
+            Return If(CurrentProject Is Nothing, Nothing, CurrentProject.PictureUrl)
         End Get
     End Property
 
@@ -244,6 +244,7 @@ Partial Public Class displayDatabase
         If k IsNot Nothing Then
             ' Falls back to the "All Projects" code when neither the key nor the value exists.
             result = k.GetValue(C_REG_SELECTED_PROJECT, "All Projects")
+            k.Close()
         Else
             result = "All Projects"
         End If
@@ -255,6 +256,7 @@ Partial Public Class displayDatabase
         k = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(C_REG_PROJECT_KEY, True)
         If k IsNot Nothing Then
             k.SetValue(C_REG_SELECTED_PROJECT, selectedProjectCode)
+            k.Close()
         End If
     End Sub
 
