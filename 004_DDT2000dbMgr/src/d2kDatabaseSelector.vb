@@ -38,9 +38,11 @@ Public Class d2kDatabaseSelector
 
         registryKey = Registry.CurrentUser.OpenSubKey(C_REG_LOCALFOLDER_KEY_ROOT, False)
 
-        If Not (registryKey Is Nothing) Then
-            Return CStr(registryKey.GetValue(C_REG_LOCALFOLDER_PATH, ""))
-        End If
+        Using registryKey
+            If Not (registryKey Is Nothing) Then
+                Return CStr(registryKey.GetValue(C_REG_LOCALFOLDER_PATH, ""))
+            End If
+        End Using
         Return ""
     End Function
 
@@ -51,6 +53,7 @@ Public Class d2kDatabaseSelector
 
         If Not (registryKey Is Nothing) Then
             registryKey.SetValue(C_REG_LOCALFOLDER_PATH, LocalFolder)
+            registryKey.Close()
         End If
     End Sub
 
@@ -60,11 +63,13 @@ Public Class d2kDatabaseSelector
 
         registryKey = Registry.CurrentUser.OpenSubKey(C_REG_LOCALFOLDER_KEY_ROOT, False)
 
-        If Not (registryKey Is Nothing) Then
-            ' Any stored value other than "0" reads as True. A missing value defaults to "0", and
-            ' a missing key gives False.
-            Return CBool(IIf(CStr(registryKey.GetValue(C_REG_LOCALFOLDER_SELECTED, "0")) = "0", False, True))
-        End If
+        Using registryKey
+            If Not (registryKey Is Nothing) Then
+                ' Any stored value other than "0" reads as True. A missing value defaults to "0", and
+                ' a missing key gives False.
+                Return CBool(IIf(CStr(registryKey.GetValue(C_REG_LOCALFOLDER_SELECTED, "0")) = "0", False, True))
+            End If
+        End Using
         Return False
     End Function
 
@@ -75,6 +80,7 @@ Public Class d2kDatabaseSelector
         If Not (registryKey Is Nothing) Then
             ' Stored as the string "-1" or "0", which is the form the reader above expects.
             registryKey.SetValue(C_REG_LOCALFOLDER_SELECTED, IIf(LocalFolder, "-1", "0"))
+            registryKey.Close()
         End If
     End Sub
 
@@ -84,9 +90,11 @@ Public Class d2kDatabaseSelector
 
         registryKey = Registry.CurrentUser.OpenSubKey(C_REG_LOCALFOLDER_KEY_ROOT, False)
 
-        If Not (registryKey Is Nothing) Then
-            Return CStr(registryKey.GetValue(C_REG_LASTZONE, ""))
-        End If
+        Using registryKey
+            If Not (registryKey Is Nothing) Then
+                Return CStr(registryKey.GetValue(C_REG_LASTZONE, ""))
+            End If
+        End Using
         Return ""
     End Function
     Private Sub SetRegisterLastZone(ByVal LocalFolder As String)
@@ -95,6 +103,7 @@ Public Class d2kDatabaseSelector
 
         If Not (registryKey Is Nothing) Then
             registryKey.SetValue(C_REG_LASTZONE, LocalFolder)
+            registryKey.Close()
         End If
     End Sub
 
@@ -272,14 +281,16 @@ Public Class d2kDatabaseSelector
             If siteKey = "" Then
                 ' search for central DDT database url in Main site
                 centralDatabaseUrl = MainSiteParameter.GetUrlFromUrlRef("DDT2000Data", MainSiteUrl)
-                ' Returns True once the central URL is found, even when opening its parameters or
-                ' zone list throws. In that case the zone fields keep their earlier values.
+                ' Returns False when opening the central parameters or zone list throws, and the
+                ' central database then counts as not loaded.
                 If Not (centralDatabaseUrl Is Nothing) Then
                     ' ok --> Display db zones 
                     Try
                         CentralDatabaseSiteParameter = New SiteParameters(centralDatabaseUrl, parametersFile)
                         CentralTabZones = CentralDatabaseSiteParameter.GetZoneList("DDT2000Data", MainSiteUrl)
                     Catch ex As Exception
+                        CentralDatabaseSiteParameter = Nothing
+                        Return False
                     End Try
                 Else
                     Return False
@@ -293,6 +304,8 @@ Public Class d2kDatabaseSelector
                         CentralDatabaseSiteParameter = New SiteParameters(centralDatabaseUrl, parametersFile)
                         CentralTabZones = CentralDatabaseSiteParameter.GetZoneList("DDT2000Data", siteKey)
                     Catch ex As Exception
+                        CentralDatabaseSiteParameter = Nothing
+                        Return False
                     End Try
                 Else
                     Return False
@@ -608,9 +621,9 @@ Public Class d2kDatabaseSelector
                 z = .Add("Central")
 
                 z.ecuListUrl = New System.Uri(customDatabaseUrl.ToString + "/" + "EcuList.xml")
-                ' The functions list always comes from the main site, so MainSiteUrl must already
-                ' be set.
-                z.FunctionsListUrl = New System.Uri(MainSiteUrl.ToString + "/JALBEREXAddressing.xml")
+                ' The functions list always comes from the main site: without one (its address
+                ' did not load) the zone has none, and its view stays empty.
+                If Not (MainSiteUrl Is Nothing) Then z.FunctionsListUrl = New System.Uri(MainSiteUrl.ToString + "/JALBEREXAddressing.xml")
                 z.ProjectsUrl = Nothing
                 z.ProjectsListUrl = Nothing
                 z.rootUrl = customDatabaseUrl
@@ -639,6 +652,9 @@ Public Class d2kDatabaseSelector
         '
         '   update the zone display and display the requested zone
         TabControlZone.Tag = Nothing
+        For i As Integer = TabControlZone.TabPages.Count - 1 To 0 Step -1
+            TabControlZone.TabPages(i).Dispose()
+        Next
         TabControlZone.TabPages.Clear()
         For Each z In tabZones
             newTab = New TabPage(z.Description(mvar_language))

@@ -192,3 +192,60 @@ Public Class d2kEcuListTests
         Assert.Equal("C", Find("0210", v))
     End Sub
 End Class
+
+''' <summary>
+''' The selector as the programs start it: hosted on a shown form (its Load reads the custom folder
+''' from the per-user key Diag\Scan), then InitParameters with the server address.
+''' </summary>
+Public Class d2kDatabaseSelectorTests
+    Inherits TempFolder
+    Implements IDisposable
+    Private Const ScanKey As String = "SOFTWARE\VB and VBA Program Settings\DDT\Diag\Scan"
+    Private ReadOnly savedFolder As Object
+    Private ReadOnly form As New Form
+    Private ReadOnly sel As New Global.DDT2000dbMgr.d2kDatabaseSelector
+
+    Public Sub New()
+        ' The main site: the addressing file, and a central database without its parameters file.
+        Directory.CreateDirectory(Path.Combine(Dir, "site"))
+        Directory.CreateDirectory(Path.Combine(Dir, "central"))
+        Directory.CreateDirectory(Path.Combine(Dir, "custom"))
+        Write(Path.Combine("site", "parameters.xml"), "<parameter><DDT2000Data><urlRef ref='default'><url>" &
+            New Uri(Path.Combine(Dir, "central")).ToString & "</url></urlRef></DDT2000Data></parameter>")
+        Write(Path.Combine("site", "JALBEREXAddressing.xml"),
+            "<Functions xmlns='DiagnosticAddressingSchema.xml'><Function Name='INJ' Address='122'/></Functions>")
+        Write(Path.Combine("custom", "inj.xml"), "<xml xmlns:ddt='http://www-diag.jalberex.com/2002/ECU'><ddt:Target Name='INJ'>" &
+            "<ddt:Function Name='INJ' Address='122'/><ddt:CAN><ddt:SendId/></ddt:CAN></ddt:Target></xml>")
+        Using k = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(ScanKey)
+            savedFolder = k.GetValue("LocalFolder")
+            k.SetValue("LocalFolder", Path.Combine(Dir, "custom"))
+        End Using
+        sel.Dock = DockStyle.Fill
+        form.Controls.Add(sel)
+        form.Show()
+    End Sub
+
+    Private Sub Close() Implements IDisposable.Dispose
+        form.Dispose()
+        Using k = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(ScanKey)
+            If savedFolder Is Nothing Then k.DeleteValue("LocalFolder", False) Else k.SetValue("LocalFolder", savedFolder)
+        End Using
+        MyBase.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub CentralDatabaseThatFailsToLoadGivesWayToTheCustomFolder()
+        sel.InitParameters(New Uri(Path.Combine(Dir, "site")).ToString)
+        Assert.Equal("All Projects", sel.CurrentProjectCode)
+        Assert.Equal(New Uri(Path.Combine(Dir, "site")).ToString & "/JALBEREXAddressing.xml", sel.CurrentProjectAddressing.ToString)
+    End Sub
+
+    <Fact>
+    Public Sub ServerAddressThatIsNoUrlLeavesTheCustomFolderWithoutProject()
+        sel.InitParameters("ddt-server")
+        Assert.Equal("", sel.CurrentProjectCode)
+        Assert.Equal("", sel.CurrentProjectName)
+        Assert.Null(sel.CurrentProjectPicture)
+        Assert.Null(sel.CurrentProjectAddressing)
+    End Sub
+End Class
