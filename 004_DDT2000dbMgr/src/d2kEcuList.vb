@@ -566,7 +566,8 @@ Public Class d2kEcuList
       Next
 
     Catch e As Exception
-      ' bad url
+      ' bad url or unreadable folder: the list file is left as it was
+      Throw
     Finally
       ' This is raised even when scanning stops early on an exception.
       RaiseEvent RefreshFinished()
@@ -817,13 +818,13 @@ Public Class d2kEcuList
             End With
 
             ' Only AutoIdents with the same diagnostic, supplier and application are ranked. A
-            ' version numerically equal to the requested one fits neither branch and is skipped in
-            ' this pass. Example: a requested version 0205 with candidates 0203, 0204 and 0210
+            ' version numerically equal to the requested one (e.g. "020a" for "020A") ranks as the
+            ' highest under. Example: a requested version 0205 with candidates 0203, 0204 and 0210
             ' keeps 0204 as under and 0210 as above.
             If (vDiag = Diagnostic And vSupp = Supplier And vAppl = vAppAsIntergerAbove) Then
 
-              ' cope with highest version under
-              If lVersionCurAbove < vAppAsIntergerUnder Then
+              ' cope with highest version under (or equal)
+              If lVersionCurAbove <= vAppAsIntergerUnder Then
                 If oEltRetainedUnder Is Nothing Then
                   ' first object under
                   lVersionRetainedUnder = lVersionCurAbove
@@ -889,13 +890,19 @@ Public Class d2kEcuList
             vAppl = CLng(Val("&h" & oEltCur.SelectSingleNode("@" & C_EL_TGT_AUTOI_SOFT_A).Value & "&"))
             lVersionCurAbove = CLng(Val("&h" & oEltCur.SelectSingleNode("@" & C_EL_TGT_AUTOI_VERS_A).Value & "&"))
 
-            ' Supplier and application must match. An equal version returns at once, and the
-            ' ExactId outputs then keep the requested values set at the start.
+            ' Supplier and application must match. An equal version returns at once, with the
+            ' ExactId outputs taken from it.
             If (vSupp = Supplier And vAppl = vAppAsIntergerAbove) Then
               ' categorize into two sets
               If lVersionCurAbove = vAppAsIntergerUnder Then
 
                 ' if a perfect match (supp, app, version) exists, take it
+                With oEltCur
+                  ExactIdDiag = CInt(CLng(.SelectSingleNode("@" & C_EL_TGT_AUTOI_DIAG_A).Value))
+                  ExactIdSupp = .SelectSingleNode("@" & C_EL_TGT_AUTOI_SUPP_A).Value
+                  ExactIdAppl = .SelectSingleNode("@" & C_EL_TGT_AUTOI_SOFT_A).Value
+                  ExactIdVers = .SelectSingleNode("@" & C_EL_TGT_AUTOI_VERS_A).Value
+                End With
                 Return CType(oEltCur.ParentNode.ParentNode, XmlElement)
 
               Else
@@ -994,8 +1001,9 @@ Public Class d2kEcuList
 
   Public Function FindTargetByName(ByVal name As String) As XmlElement
     Dim oElt As XmlElement = Nothing
-    ' This returns the first target with that Name across all functions.
-    oElt = odocEcuList.SelectSingleNode("/" & C_EL_ROOT & "/" & C_EL_FUNCTION & "/" & C_EL_TARGET & "[@" & C_EL_TGT_NAME_A & " = """ & Replace(name, """", """""") & """]")
+    ' This returns the first target with that Name across all functions. A double quote in the
+    ' name is joined in as '"' through concat, XPath 1.0 having no escape within a literal.
+    oElt = odocEcuList.SelectSingleNode("/" & C_EL_ROOT & "/" & C_EL_FUNCTION & "/" & C_EL_TARGET & "[@" & C_EL_TGT_NAME_A & " = concat(""" & Replace(name, """", """, '""', """) & """, '')]")
     FindTargetByName = oElt
   End Function
 
