@@ -15,7 +15,8 @@ export MONO_IOMAP=all
 # The panels open the ECU database of the per-user setting: point it at the stand-in.
 bash stubs/setup-database.sh
 status=0
-xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "${dlls[@]}" -noshadow 2>&1 | tee /tmp/xunit-out.txt || status=$?
+# One test class at a time: WinForms under Mono (X11, fonts) is not safe from two threads at once.
+xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "${dlls[@]}" -noshadow -parallel none 2>&1 | tee /tmp/xunit-out.txt || status=$?
 awk '/Total: +[0-9]+/ { gsub(",", ""); for (i = 1; i <= NF; i++) { if ($i == "Total:") t += $(i+1); if ($i == "Failed:") f += $(i+1); if ($i == "Errors:") e += $(i+1) } }
      END { printf "%d passed, %d failed\n", t - f - e, f + e }' /tmp/xunit-out.txt
 exit $status
