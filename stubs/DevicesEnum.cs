@@ -1,4 +1,4 @@
-// Stand-in for the USB board enumerator (DevicesEnumClass of the 006 interop, a device service): it lists the
+// Stand-in for the USB board enumerator (DevicesEnumClass of the DevicesEnumeration interop, a device service): it lists the
 // stand-in diagnostic boards that DIAGBOARD_IN names (see stubs/DiagBoard.cs) and raises no events.
 namespace DevicesEnumeration
 {

@@ -1,4 +1,4 @@
-// Stand-in for the diagnostic interface board and its driver (the DiagDevDiagInterface coclass of 002, a USB
+// Stand-in for the diagnostic interface board and its driver (the DiagDevDiagInterface coclass of DiagDevDiagXML, a USB
 // CAN device): it runs the driver's XML scripts against files instead of a CAN bus.
 // DIAGBOARD_IN names the frame file of each board (several separated by Path.PathSeparator); default
 // <ApplicationData>/DiagBoard/SIMBOARD.in. A board's serial number (its BoardName) is the file name without

@@ -1,5 +1,5 @@
 // Stand-in for VBA.Collection, the collection of the VBA library in the Visual Basic 6 runtime
-// type library (outside code; 007's TargetItem names it). Only the name is declared: nothing calls it.
+// type library (outside code; DDT2000BuilderLibXml's TargetItem names it). Only the name is declared: nothing calls it.
 namespace VBA
 {
     using System.Runtime.InteropServices;

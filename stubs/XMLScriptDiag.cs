@@ -1,5 +1,5 @@
 // Stand-in for the XMLScriptDiag type library (the script interface of the diagnostic board's driver):
-// the interfaces the 002 interop names, as plain managed interfaces; stubs/DiagBoard.cs implements them.
+// the interfaces the DiagDevDiagXML interop names, as plain managed interfaces; stubs/DiagBoard.cs implements them.
 namespace XMLScriptDiag
 {
     public interface _DiagInterface

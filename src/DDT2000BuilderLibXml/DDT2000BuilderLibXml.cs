@@ -123,7 +123,7 @@ namespace DDT2000BuilderLibXml
     }
 
     /// <summary>
-    /// One data of a target (Data of the description), held by managed code: 008's data inherits it.
+    /// One data of a target (Data of the description), held by managed code: SimulateurLibrary's data inherits it.
     /// </summary>
     [Guid("F7EDE64D-CFD7-4EDA-813B-387AC5110716"), ClassInterface(ClassInterfaceType.None), TypeLibType(TypeLibTypeFlags.FCanCreate)]
     public class DataItemClass : _DataItem, DataItem
