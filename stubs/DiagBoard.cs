@@ -29,7 +29,7 @@ namespace DiagDevDiagXML
             return s.Split(Path.PathSeparator);
         }
 
-        void DiagDevDiagInterface___v0._VtblGap7_3() { }
+        void DiagDevDiagInterface._VtblGap7_3() { }
 
         public XMLScriptDiag.DiagInterface Interface { get { return this; } }
 

@@ -127,8 +127,12 @@ namespace DiagDevDiagXML
         public virtual extern void set_CallBack([In, MarshalAs(UnmanagedType.Interface)] XMLScriptDiag.SpyCallBack p0);
     }
 
-    [ComImport, TypeLibType(TypeLibTypeFlags.FHidden), Guid("0F5A1A87-5685-11D5-8242-00A0246F415C")]
-    public interface DiagDevDiagInterface___v0
+    /// <summary>
+    /// The coclass interface: VB's New creates its CoClass, here the managed stand-in of the board
+    /// (stubs/DiagBoard.cs), since the ComImport class cannot be created without COM.
+    /// </summary>
+    [ComImport, TypeLibType(TypeLibTypeFlags.FHidden), Guid("0F5A1A87-5685-11D5-8242-00A0246F415C"), CoClass(typeof(DiagBoard))]
+    public interface DiagDevDiagInterface
     {
         /// <summary>
         /// Same reservation: the Interface getter must land after three unused vtable slots, so

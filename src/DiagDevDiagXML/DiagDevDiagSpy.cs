@@ -2,15 +2,6 @@ namespace DiagDevDiagXML
 {
     using System.Runtime.InteropServices;
 
-    /// <summary>
-    /// The coclass interface: VB's New creates its CoClass, here the managed stand-in of the board
-    /// (stubs/DiagBoard.cs), since the ComImport class cannot be created without COM.
-    /// </summary>
-    [ComImport, Guid("0F5A1A87-5685-11D5-8242-00A0246F415C"), CoClass(typeof(DiagBoard))]
-    public interface DiagDevDiagInterface : DiagDevDiagInterface___v0
-    {
-    }
-
     [ComImport, Guid("0F5A1A88-5685-11D5-8242-00A0246F415C"), CoClass(typeof(DiagDevDiagSpyClass))]
     public interface DiagDevDiagSpy : _DiagDevDiagSpy, __DiagDevDiagSpy_Event
     {
