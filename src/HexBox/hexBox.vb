@@ -14,9 +14,9 @@ Public Class hexBox
 
     Private delkey As Boolean
     Private Sub hexBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
-        ' And binds tighter than Or, so this accepts 0-9, A-F, a-f and backspace (8); lower case
+        ' And binds tighter than Or, so this accepts 0-9, A-F, a-f and backspace; lower case
         ' is shown in upper case by CharacterCasing.
-        If Asc(e.KeyChar) >= 48 And Asc(e.KeyChar) <= 57 Or Asc(e.KeyChar) >= 65 And Asc(e.KeyChar) <= 70 Or Asc(e.KeyChar) >= 97 And Asc(e.KeyChar) <= 102 Or Asc(e.KeyChar) = 8 Then
+        If Asc(e.KeyChar) >= 48 And Asc(e.KeyChar) <= 57 Or Asc(e.KeyChar) >= 65 And Asc(e.KeyChar) <= 70 Or Asc(e.KeyChar) >= 97 And Asc(e.KeyChar) <= 102 Or e.KeyChar = ControlChars.Back Then
             e.Handled = False
         Else
             e.Handled = True
@@ -24,7 +24,7 @@ Public Class hexBox
         ' Tells the next TextChanged whether the change came from backspace on the caret or on one
         ' selected digit (the "0" the padding selects); a selection of several digits is only
         ' deleted, and a backspace at the start changes nothing, so neither sets it.
-        If Asc(e.KeyChar) = 8 And Me.SelectionLength < 2 And Me.SelectionStart + Me.SelectionLength > 0 Then delkey = True Else delkey = False
+        If e.KeyChar = ControlChars.Back And Me.SelectionLength < 2 And Me.SelectionStart + Me.SelectionLength > 0 Then delkey = True Else delkey = False
     End Sub
 
     Public Property Value() As Decimal
@@ -38,7 +38,7 @@ Public Class hexBox
 
         End Get
         Set(ByVal Value As Decimal)
-            Me.Text = Hex(Value).ToString
+            Me.Text = Hex(Value)
         End Set
     End Property
     Dim PropertyValueSigned As Boolean
@@ -87,7 +87,7 @@ Public Class hexBox
                     Me.SelectionStart = 0
                     Me.SelectionLength = 1
                 Else
-                    Dim s As String = s & Me.Text.Substring(cursor, Me.Text.Length - cursor)
+                    Dim s As String = Me.Text.Substring(cursor, Me.Text.Length - cursor)
                     Me.Text = s
                     Me.SelectionStart = 0
                 End If
