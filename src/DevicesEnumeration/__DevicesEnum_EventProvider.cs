@@ -26,25 +26,9 @@ namespace DevicesEnumeration {
             UCOMIConnectionPoint tmp = null;
             // Interface id of the event interface whose connection point is requested from the
             // container.
-            Guid g = new System.Guid(new byte[] {
-                    92,
-                    228,
-                    159,
-                    74,
-                    105,
-                    129,
-                    122,
-                    75,
-                    129,
-                    151,
-                    116,
-                    5,
-                    120,
-                    9,
-                    164,
-                    43});
+            Guid g = typeof(__DevicesEnum).GUID;
             m_ConnectionPointContainer.FindConnectionPoint(ref g, out tmp);
-            m_ConnectionPoint = ((UCOMIConnectionPoint)(tmp));
+            m_ConnectionPoint = tmp;
             // A new list is created with each lookup, so the list exists only while a connection
             // point is held.
             m_aEventSinkHelpers = new System.Collections.ArrayList();
