@@ -35,7 +35,7 @@ namespace DDT2000BuilderLibXml
                                                              0x39
                                                          });
             m_ConnectionPointContainer.FindConnectionPoint(ref tmp, out pICP);
-            m_ConnectionPoint = (UCOMIConnectionPoint) pICP;
+            m_ConnectionPoint = pICP;
             m_aEventSinkHelpers = new ArrayList();
         }
 
