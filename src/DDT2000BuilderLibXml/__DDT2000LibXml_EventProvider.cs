@@ -16,7 +16,7 @@ namespace DDT2000BuilderLibXml
             UCOMIConnectionPoint pICP = null;
             // These bytes form the interface id passed to FindConnectionPoint to select the event
             // connection point.
-            System.Guid tmp = new System.Guid(new byte[] {
+            System.Guid sourceInterfaceId = new System.Guid(new byte[] {
                                                              0x96,
                                                              0x40,
                                                              0xb5,
@@ -34,7 +34,7 @@ namespace DDT2000BuilderLibXml
                                                              0x2e,
                                                              0x39
                                                          });
-            m_ConnectionPointContainer.FindConnectionPoint(ref tmp, out pICP);
+            m_ConnectionPointContainer.FindConnectionPoint(ref sourceInterfaceId, out pICP);
             m_ConnectionPoint = pICP;
             m_aEventSinkHelpers = new ArrayList();
         }
