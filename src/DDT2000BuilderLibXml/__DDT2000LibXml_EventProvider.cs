@@ -14,26 +14,9 @@ namespace DDT2000BuilderLibXml
         private void Init()
         {
             UCOMIConnectionPoint pICP = null;
-            // These bytes form the interface id passed to FindConnectionPoint to select the event
+            // The event interface's id, passed to FindConnectionPoint to select the event
             // connection point.
-            System.Guid sourceInterfaceId = new System.Guid(new byte[] {
-                                                             0x96,
-                                                             0x40,
-                                                             0xb5,
-                                                             0x9e,
-                                                             0xe9,
-                                                             0xee,
-                                                             0x6a,
-                                                             0x4e,
-                                                             0x8e,
-                                                             0x60,
-                                                             0x75,
-                                                             190,
-                                                             108,
-                                                             0x5b,
-                                                             0x2e,
-                                                             0x39
-                                                         });
+            System.Guid sourceInterfaceId = typeof(__DDT2000LibXml).GUID;
             m_ConnectionPointContainer.FindConnectionPoint(ref sourceInterfaceId, out pICP);
             m_ConnectionPoint = pICP;
             m_aEventSinkHelpers = new ArrayList();
