@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Xml
 Imports ICSharpCode.SharpZipLib
-Imports ICSharpCode.SharpZipLib.Checksums
+Imports ICSharpCode.SharpZipLib.Checksum
 Imports ICSharpCode.SharpZipLib.Zip
 
 Public Class Form1
