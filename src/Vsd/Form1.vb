@@ -222,7 +222,7 @@ Public Class Form1
 
                 ' Any occurrence of "EcuCollection" in the XML text, even inside a value or
                 ' comment, is accepted as a project.
-                If ProjdocXml.InnerXml.ToString.IndexOf("EcuCollection", 0) = -1 Then
+                If ProjdocXml.InnerXml.IndexOf("EcuCollection", 0) = -1 Then
                     ProjdocXml = Nothing
                     MsgBox("This file is not a Simulator Project !", MsgBoxStyle.Critical, "Error")
                     Ihm12.Visible = True
@@ -398,7 +398,7 @@ Public Class Form1
 
                 'on rempli la listview
                 Do Until IsNothing(objZipEntry)
-                    ListView1.Items.Add(objZipEntry.Name.ToString)
+                    ListView1.Items.Add(objZipEntry.Name)
                     Dim bytebuffer() As Byte
                     Dim intBufferSize As Integer = 2048
                     ReDim bytebuffer(intBufferSize)
