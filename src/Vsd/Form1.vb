@@ -47,10 +47,10 @@ Public Class Form1
 
     Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
 
-        Dim os As Form2
-        os = New Form2
-        os.setShow()
-        os.ShowDialog()
+        Dim Logform As Form2
+        Logform = New Form2
+        Logform.setShow()
+        Logform.ShowDialog()
 
     End Sub
 
