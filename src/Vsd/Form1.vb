@@ -311,17 +311,17 @@ Public Class Form1
             ' gives bound -1, which is a zero-length array.
             Dim bytebuffer(fs.Length - 1) As Byte
             fs.Read(bytebuffer, 0, bytebuffer.Length)
-            Dim objZipEnter As New Zip.ZipEntry(ProjectDialog1.FileName)
+            Dim objZipEntry As New Zip.ZipEntry(ProjectDialog1.FileName)
 
-            objZipEnter.DateTime = DateTime.Now
+            objZipEntry.DateTime = DateTime.Now
             ' Size and CRC are set before PutNextEntry so the entry header carries them. crc.Reset is
             ' needed because one Crc32 is reused for every entry.
-            objZipEnter.Size = fs.Length
+            objZipEntry.Size = fs.Length
             fs.Close()
             crc.Reset()
             crc.Update(bytebuffer)
-            objZipEnter.Crc = crc.Value
-            objZip.PutNextEntry(objZipEnter)
+            objZipEntry.Crc = crc.Value
+            objZip.PutNextEntry(objZipEntry)
             objZip.Write(bytebuffer, 0, bytebuffer.Length)
 
 
@@ -333,15 +333,15 @@ Public Class Form1
                 ' CType to Int32 overflows for files larger than Int32.MaxValue bytes.
                 ReDim bytebuffer(CType(fs.Length - 1, Int32))
                 fs.Read(bytebuffer, 0, bytebuffer.Length)
-                objZipEnter = New Zip.ZipEntry(FicheFichier)
+                objZipEntry = New Zip.ZipEntry(FicheFichier)
 
-                objZipEnter.DateTime = DateTime.Now
-                objZipEnter.Size = fs.Length
+                objZipEntry.DateTime = DateTime.Now
+                objZipEntry.Size = fs.Length
                 fs.Close()
                 crc.Reset()
                 crc.Update(bytebuffer)
-                objZipEnter.Crc = crc.Value
-                objZip.PutNextEntry(objZipEnter)
+                objZipEntry.Crc = crc.Value
+                objZip.PutNextEntry(objZipEntry)
                 objZip.Write(bytebuffer, 0, bytebuffer.Length)
             Next
 
