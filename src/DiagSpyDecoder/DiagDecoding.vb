@@ -15,7 +15,7 @@ Public Class DataFormat
     Default Public Overridable Property Value(ByVal b() As Byte) As Object
         Get
             ' Bits are rounded up to whole bytes, e.g. 12 bits give 2.
-            Dim l As Integer = CInt((BitCount + 7) >> 3)
+            Dim l As Integer = (BitCount + 7) >> 3
             Dim bytes(l - 1) As Byte
             Array.Copy(b, ByteOffset, bytes, 0, l)
             Return bytes
@@ -26,7 +26,7 @@ Public Class DataFormat
     End Property
     Public Overridable Property Text(ByVal b() As Byte) As String
         Get
-            Dim l As Integer = CInt((BitCount + 7) >> 3)
+            Dim l As Integer = (BitCount + 7) >> 3
             Dim sb As New StringBuilder(2 * l)
             sb.Length = 2 * l
             Hexadecimal.ToHex(sb, 0, b, ByteOffset, l)
@@ -38,7 +38,7 @@ Public Class DataFormat
     End Property
     Public Overridable Property Ascii(ByVal b() As Byte) As String
         Get
-            Dim l As Integer = CInt((BitCount + 7) >> 3)
+            Dim l As Integer = (BitCount + 7) >> 3
             Dim a As String
             For i As Integer = ByteOffset To ByteOffset + l - 1
                 ' Control bytes and bytes above &H7F become "?". &H7F itself passes.
@@ -58,7 +58,7 @@ Public Class DataFormat
     ''' </summary>
     Public Overridable WriteOnly Property Mask(ByVal b() As Byte) As Boolean
         Set(ByVal v As Boolean)
-            Dim L As Integer = CInt((BitCount + 7) >> 3)
+            Dim L As Integer = (BitCount + 7) >> 3
             If v Then
                 For i As Integer = 0 To L - 1
                     b(ByteOffset + i) = &HFF
@@ -94,7 +94,7 @@ Public Class AsciiDataFormat
     End Property
     Public Overrides Property Text(ByVal b() As Byte) As String
         Get
-            Dim l As Integer = CInt((BitCount + 7) >> 3)
+            Dim l As Integer = (BitCount + 7) >> 3
             Dim Sb As New StringBuilder(l)
             Sb.Length = l
             For i As Integer = 0 To l - 1
@@ -190,7 +190,7 @@ Public Class NumericDataFormat
 
     Public Overrides WriteOnly Property Mask(ByVal b() As Byte) As Boolean
         Set(ByVal v As Boolean)
-            Dim L As Integer = CInt((BitOffset + BitCount + 7) >> 3)
+            Dim L As Integer = (BitOffset + BitCount + 7) >> 3
             If v Then
                 For i As Integer = ByteOffset To ByteOffset + L - 1
                     b(i) = &HFF
