@@ -19,7 +19,6 @@ Public Class CANMessageSet
             ' would overflow the Integer key and can be no CAN id, so such a request is not added.
             If Len(sb) > 8 Then Continue While
             Dim bytes As Integer = CInt(Val("&H" + sb))
-            Dim reqName As String = CStr(n.Evaluate("string(@Name)"))
             ' Hashtable.Add throws on a duplicate key, so two requests with the same sent bytes
             ' stop this constructor.
             Add(bytes, n)
@@ -202,8 +201,7 @@ Public Class DiagnosticTargets
     Public Function EcuName(ByVal address As Byte) As String
         Dim nvg As System.Xml.XPath.XPathNavigator = h.Item(address)
         If nvg IsNot Nothing Then
-            Dim name As String = nvg.Evaluate("string(@Name)")
-            Return name
+            Return nvg.Evaluate("string(@Name)")
 
         End If
         Return ""
@@ -466,14 +464,12 @@ Public Class DiagSpyTrace
         Dim ev As String
         Dim Value2 As String
         Dim id As Integer
-        Dim [SHort] As New DateTime(1901, 1, 1)
-        Dim Origin As DateTime = [SHort]
+        Dim Origin As New DateTime(1901, 1, 1)
         ' Ticks minus ToFileTime equals the tick count of 1601-01-01 plus the local UTC offset for
         ' 1901. Origin therefore becomes the Windows file-time epoch shifted to local time, so the
         ' timings value, in milliseconds since that epoch, yields local time.
         Dim ts As System.TimeSpan = New TimeSpan(Origin.Ticks - Origin.ToFileTime)
-        Dim tics As New System.TimeSpan(ts.Ticks)
-        Origin = New DateTime(tics.Ticks)
+        Origin = New DateTime(ts.Ticks)
         Ids = New CANStatdata
         Events = New ArrayList
         Dim st As StatData
