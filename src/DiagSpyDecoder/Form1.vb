@@ -1078,7 +1078,7 @@ Public Class Form1
                             ' Every K byte gets its own row. Only the first row of a completed
                             ' frame later gets a Diag column, which DiagnosticRowHandler relies
                             ' on.
-                            xset = New ListViewItem(CStr(CType(ce.time.Subtract(Me.tr.StartTime).TotalSeconds, Double).ToString("0.000")))
+                            xset = New ListViewItem(ce.time.Subtract(Me.tr.StartTime).TotalSeconds.ToString("0.000"))
                             xset.Tag = ce
                             Dim kb As KByte
                             kb = CType(ce, KByte)
@@ -1201,7 +1201,7 @@ Public Class Form1
 
                         Try
                             ' If the reply id is absent from the trace, the reply count stays 0.
-                            ResultReceivedLength = CInt(Me.tr.Ids.Item(dif.RId).Count)
+                            ResultReceivedLength = Me.tr.Ids.Item(dif.RId).Count
                         Catch e As Exception
                         End Try
 
@@ -1215,7 +1215,7 @@ Public Class Form1
                                 cmf = CType(ce, DiagSpyDecoder.CANFRame)
                                 If cmf.id = dif.RId Or cmf.id = dif.XId Then
 
-                                    xset = New ListViewItem(CType(ce.time.Subtract(Me.tr.StartTime).TotalSeconds, Double).ToString("0.000"))
+                                    xset = New ListViewItem(ce.time.Subtract(Me.tr.StartTime).TotalSeconds.ToString("0.000"))
                                     xset.Tag = ce
                                     ListItems(itemIndex) = xset
                                     itemIndex += 1
@@ -1336,7 +1336,7 @@ Public Class Form1
                         ddf = Me.Addresses.Item(df1.FunctionName)
                         Dim ResultReceivedLength As Integer = 0
                         Try
-                            ResultReceivedLength = CInt(Me.tr.Ids.Item(ddf.RId).Count)
+                            ResultReceivedLength = Me.tr.Ids.Item(ddf.RId).Count
                         Catch e As Exception
                         End Try
 
@@ -1353,7 +1353,7 @@ Public Class Form1
                                 Dim cmf As DiagSpyDecoder.CANFRame
                                 cmf = CType(ce, DiagSpyDecoder.CANFRame)
                                 If cmf.id = ddf.RId Or cmf.id = ddf.XId Then
-                                    xset = New ListViewItem(CType(ce.time.Subtract(Me.tr.StartTime).TotalSeconds, Double).ToString("0.000"))
+                                    xset = New ListViewItem(ce.time.Subtract(Me.tr.StartTime).TotalSeconds.ToString("0.000"))
 
                                     xset.Tag = ce
                                     ListItems(itemIndex) = xset
@@ -1481,7 +1481,7 @@ Public Class Form1
                                 Dim cmf As DiagSpyDecoder.CANFRame
                                 cmf = CType(ce, DiagSpyDecoder.CANFRame)
                                 If cmf.id = j Then
-                                    xset = New ListViewItem(CType(ce.time.Subtract(Me.tr.StartTime).TotalSeconds, Double).ToString("0.000"))
+                                    xset = New ListViewItem(ce.time.Subtract(Me.tr.StartTime).TotalSeconds.ToString("0.000"))
 
                                     xset.Tag = ce
                                     ListItems(itemIndex) = xset
@@ -1790,8 +1790,8 @@ Public Class Form1
             Try
                 ' Non-numeric text, such as the K row's Id, makes CInt throw, and the pair
                 ' compares as -1.
-                Return CInt(Me.SortOrder * (CInt(DirectCast(x, ListViewItem).SubItems(col).Text) - _
-                       CInt(DirectCast(y, ListViewItem).SubItems(col).Text)))
+                Return Me.SortOrder * (CInt(DirectCast(x, ListViewItem).SubItems(col).Text) - _
+                       CInt(DirectCast(y, ListViewItem).SubItems(col).Text))
             Catch e As Exception
                 Return -1
             End Try
