@@ -693,9 +693,7 @@ Public Class Form1
             '''''decode the selected row
             For Each li As ListViewItem In Me.ListViewDecode.Items
                 Dim df As DataFormat
-                Dim format As String
 
-                format = li.Text
                 df = CType(li.Tag, DataFormat)
                 Try
                     ' Each format reads its field from the whole payload. Only NumericDataFormat
@@ -735,9 +733,7 @@ Public Class Form1
 
         For Each li As ListViewItem In Me.ListViewDecode.Items
             Dim df As DataFormat
-            Dim format As String
 
-            format = li.Text
             df = CType(li.Tag, DataFormat)
             Try
                 li.SubItems(1).Text = df.Text(b)
@@ -1042,9 +1038,6 @@ Public Class Form1
             t3 = GetType(DiagSpyDecoder.KByte)
             t1 = GetType(DiagSpyDecoder.KBreak)
 
-            Dim ecuOnVInfo As String = ""
-            Dim ecuOnVInfoName As String = ""
-
             Cursor = Cursors.WaitCursor
             Me.ClearDisplay()
             ReDim ListItems(-1)
@@ -1195,8 +1188,7 @@ Public Class Form1
                                 ecuId = &H7A 'diag id
                         End Select
 
-                        Dim df As New DiagInfos(ecuId, j, 3)
-                        Dim dif As DiagInfos = df
+                        Dim dif As New DiagInfos(ecuId, j, 3)
                         Dim ResultReceivedLength As Integer = 0
 
                         Try
@@ -1470,8 +1462,7 @@ Public Class Form1
                     Else
                         AddHandler Me.ListViewRaw.SelectedIndexChanged, AddressOf MessagetSetRowHandler
                         Me.RawRowsAreMessageSet = True
-                        Dim ebf As BufferDescription
-                        ebf = Me.SetCANDataFormat(j) 'Use name of canmessage as frame
+                        Me.SetCANDataFormat(j) 'Use name of canmessage as frame
                         itemIndex = 0
                         ' Sized from the Id's count column.
                         ReDim ListItems(CInt(.SubItems(IdCount.Index).Text) - 1)
@@ -1786,7 +1777,6 @@ Public Class Form1
         End Sub
 
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
-            Dim returnVal As Integer = -1
             Try
                 ' Non-numeric text, such as the K row's Id, makes CInt throw, and the pair
                 ' compares as -1.
@@ -1820,7 +1810,6 @@ Public Class Form1
         End Sub
 
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
-            Const returnVal As Double = -1
             Try
                 If CDbl(DirectCast(x, ListViewItem).SubItems(col).Text) > _
                        CDbl(DirectCast(y, ListViewItem).SubItems(col).Text) Then
@@ -1848,7 +1837,6 @@ Public Class Form1
         ''' TimedEvent compares as -1.
         ''' </summary>
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
-            Dim returnVal As Integer = -1
             Try
                 Dim evt1 As TimedEvent
                 Dim evt2 As TimedEvent
