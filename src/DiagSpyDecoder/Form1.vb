@@ -431,7 +431,7 @@ Public Class Form1
             Me.IdentFormats.Add("VDiag", New NumericDataFormat(56, 8, EndianMode.Little, False))
             Me.IdentFormats.Add("Supplier", New AsciiDataFormat(8, 3))
             Me.IdentFormats.Add("Soft", New DataFormat(16, 2))
-            Me.IdentFormats.Add(C_DDTREG_LM_VERSION, New DataFormat(18, 2))
+            Me.IdentFormats.Add("Version", New DataFormat(18, 2))
 
             Dim zn As New EnumeratedDataFormat(9, 3, EndianMode.Little, False)
             zn.Add(0, "0")
@@ -482,7 +482,7 @@ Public Class Form1
             Me.WriteHistoFormat.Add("Supplier", New AsciiDataFormat(12, 3))
             Me.WriteHistoFormat.Add("Hardware Reference", New DataFormat(15, 5))
             Me.WriteHistoFormat.Add("Soft", New DataFormat(20, 2))
-            Me.WriteHistoFormat.Add(C_DDTREG_LM_VERSION, New DataFormat(22, 2))
+            Me.WriteHistoFormat.Add("Version", New DataFormat(22, 2))
             Me.WriteHistoFormat.Add("Tuning", New DataFormat(24, 2))
 
             Me.LogFormat = New BufferDescription()
@@ -817,7 +817,7 @@ Public Class Form1
                 supplier = df.Ascii(Docbuffer)
                 df = Me.IdentFormats("Soft")
                 soft = df.Text(Docbuffer)
-                df = Me.IdentFormats(C_DDTREG_LM_VERSION)
+                df = Me.IdentFormats("Version")
                 x = df.Text(Docbuffer)
                 href = Me.D2kDatabaseSelector1.FindHrefTargetByIdentification( _
                        address, _
@@ -846,7 +846,7 @@ Public Class Form1
                 supplier = df.Ascii(Docbuffer)
                 df = Me.IdentFormats("Soft")
                 soft = df.Text(Docbuffer)
-                df = Me.IdentFormats(C_DDTREG_LM_VERSION)
+                df = Me.IdentFormats("Version")
                 x = df.Text(Docbuffer)
                 href = Me.D2kDatabaseSelector1.FindHrefTargetByIdentification( _
                        address, _
@@ -891,7 +891,7 @@ Public Class Form1
                 supplier = df.Ascii(buff)
                 df = Me.IdentFormats("Soft")
                 soft = df.Text(buff)
-                df = Me.IdentFormats(C_DDTREG_LM_VERSION)
+                df = Me.IdentFormats("Version")
                 x = df.Text(buff)
                 href = Me.D2kDatabaseSelector1.FindHrefTargetByIdentification( _
                        address, _
