@@ -798,16 +798,16 @@ Public Class Form1
     ''' </summary>
     Private Function FindEcuHref(ByVal address As Integer, ByVal Docbuffer As Byte()) As String
         Dim df As DataFormat
-        Dim CompatibilityLevel As String
-        Dim split1 As Integer
-        Dim split2 As String
-        Dim split3 As String
+        Dim exactSoft As String
+        Dim exactVDiag As Integer
+        Dim exactSupplier As String
+        Dim exactVersion As String
         Dim href As Uri
 
         If Docbuffer.Length = 26 AndAlso Docbuffer(0) = &H61 AndAlso Docbuffer(1) = &H80 Then
             'Vidage buffer
             Try
-                Dim x As String
+                Dim version As String
                 Dim vdiag As Integer
                 Dim supplier As String
                 Dim soft As String
@@ -818,17 +818,17 @@ Public Class Form1
                 df = Me.IdentFormats("Soft")
                 soft = df.Text(Docbuffer)
                 df = Me.IdentFormats("Version")
-                x = df.Text(Docbuffer)
+                version = df.Text(Docbuffer)
                 href = Me.D2kDatabaseSelector1.FindHrefTargetByIdentification( _
                        address, _
                        vdiag, _
                        supplier, _
                        soft, _
-                       x, _
-                       split1, _
-                       split2, _
-                       CompatibilityLevel, _
-                       split3)
+                       version, _
+                       exactVDiag, _
+                       exactSupplier, _
+                       exactSoft, _
+                       exactVersion)
             Catch ex As Exception
                 MsgBox(ex.ToString())
             End Try
@@ -836,7 +836,7 @@ Public Class Form1
         If Docbuffer.Length = 26 AndAlso Docbuffer(0) = &H61 AndAlso Docbuffer(1) = &HF0 Then
             'programming
             Try
-                Dim x As String
+                Dim version As String
                 Dim vdiag As Integer
                 Dim supplier As String
                 Dim soft As String
@@ -847,27 +847,27 @@ Public Class Form1
                 df = Me.IdentFormats("Soft")
                 soft = df.Text(Docbuffer)
                 df = Me.IdentFormats("Version")
-                x = df.Text(Docbuffer)
+                version = df.Text(Docbuffer)
                 href = Me.D2kDatabaseSelector1.FindHrefTargetByIdentification( _
                        address, _
                        vdiag, _
                        supplier, _
                        soft, _
-                       x, _
-                       split1, _
-                       split2, _
-                       CompatibilityLevel, _
-                       split3)
+                       version, _
+                       exactVDiag, _
+                       exactSupplier, _
+                       exactSoft, _
+                       exactVersion)
                 href = Me.D2kDatabaseSelector1.FindHrefTargetByIdentification( _
                        address, _
                        vdiag, _
                        supplier, _
                        soft, _
-                       x, _
-                       split1, _
-                       split2, _
-                       CompatibilityLevel, _
-                       split3)
+                       version, _
+                       exactVDiag, _
+                       exactSupplier, _
+                       exactSoft, _
+                       exactVersion)
             Catch ex As Exception
                 MsgBox(ex.ToString())
             End Try
@@ -881,7 +881,7 @@ Public Class Form1
                 ' Copies bytes 4 to 29 so the IdentFormats offsets apply unchanged.
                 Array.Copy(Docbuffer, 4, buff, 0, 26)
 
-                Dim x As String
+                Dim version As String
                 Dim vdiag As Integer
                 Dim supplier As String
                 Dim soft As String
@@ -892,17 +892,17 @@ Public Class Form1
                 df = Me.IdentFormats("Soft")
                 soft = df.Text(buff)
                 df = Me.IdentFormats("Version")
-                x = df.Text(buff)
+                version = df.Text(buff)
                 href = Me.D2kDatabaseSelector1.FindHrefTargetByIdentification( _
                        address, _
                        vdiag, _
                        supplier, _
                        soft, _
-                       x, _
-                       split1, _
-                       split2, _
-                       CompatibilityLevel, _
-                       split3)
+                       version, _
+                       exactVDiag, _
+                       exactSupplier, _
+                       exactSoft, _
+                       exactVersion)
             Catch ex As Exception
                 MsgBox(ex.ToString())
             End Try
