@@ -1008,24 +1008,24 @@ Public Class Form1
     Private Sub DisplayIdDetail(ByVal lv As ListViewItem)
         ''determines whether we should display diag, messageset or KHisto
         Dim ecuId As Byte
-        Dim buffer3 As Byte()
+        Dim payload As Byte()
         Dim Currentitem As ListViewItem
         Dim itemIndex As Integer
         Dim KHeaderLen As Integer
         Dim KByteIndex As Integer
-        Dim buffer2 As Byte()
+        Dim kFrame As Byte()
         Dim KByteLen As Integer
-        Dim c3 As Integer
-        Dim buffer4 As Byte()
+        Dim kwpBytesRead As Integer
+        Dim kwpFrame As Byte()
         Dim CANBufferLen As Integer
-        Dim ecuId2 As Integer
+        Dim kwpFrameId As Integer
 
         Me.ListViewRaw.BeginUpdate()
         Me.ListViewDecode.BeginUpdate()
         Try
-            Dim t3 As Type
-            Dim t2 As Type
-            Dim t1 As Type
+            Dim kByteType As Type
+            Dim canFrameType As Type
+            Dim kBreakType As Type
             Dim ListItems() As ListViewItem
 
             Dim ce As TimedEvent
@@ -1034,9 +1034,9 @@ Public Class Form1
             Dim i As Integer
             Dim j As Integer
 
-            t2 = GetType(DiagSpyDecoder.CANFRame)
-            t3 = GetType(DiagSpyDecoder.KByte)
-            t1 = GetType(DiagSpyDecoder.KBreak)
+            canFrameType = GetType(DiagSpyDecoder.CANFRame)
+            kByteType = GetType(DiagSpyDecoder.KByte)
+            kBreakType = GetType(DiagSpyDecoder.KBreak)
 
             Cursor = Cursors.WaitCursor
             Me.ClearDisplay()
@@ -1058,7 +1058,7 @@ Public Class Form1
 
                         ' A K-line break ends any partial frame: its first row turns red and byte
                         ' collection restarts.
-                        If ce.GetType Is t1 Then
+                        If ce.GetType Is kBreakType Then
                             If Not Currentitem Is Nothing Then
                                 Currentitem.BackColor = Color.Red
                                 Currentitem = Nothing
@@ -1067,7 +1067,7 @@ Public Class Form1
                             KByteIndex = 0
 
                             Continue For
-                        ElseIf ce.GetType Is t3 Then
+                        ElseIf ce.GetType Is kByteType Then
                             ' Every K byte gets its own row. Only the first row of a completed
                             ' frame later gets a Diag column, which DiagnosticRowHandler relies
                             ' on.
@@ -1079,8 +1079,8 @@ Public Class Form1
                             ' until the length is known at index 3.
                             If KByteIndex = 0 Then
                                 Currentitem = xset
-                                ReDim buffer2(3)
-                                buffer2(KByteIndex) = kb.b
+                                ReDim kFrame(3)
+                                kFrame(KByteIndex) = kb.b
                             ElseIf KByteIndex = 3 Then
                                 ' At the 4th byte the KWP header is known. Non-zero format bits
                                 ' 7-6 mean an addressed header. The low 6 bits give the data
@@ -1089,8 +1089,8 @@ Public Class Form1
                                 ' when present. Format &H83 gives 3 + 4 = 7 bytes with a 3-byte
                                 ' header. Format &H80 with length byte 10 gives 10 + 5 = 15 bytes
                                 ' with a 4-byte header.
-                                If (buffer2(0) And &HC0) <> 0 Then 'length or length defected ?
-                                    KByteLen = buffer2(0) And &H3F
+                                If (kFrame(0) And &HC0) <> 0 Then 'length or length defected ?
+                                    KByteLen = kFrame(0) And &H3F
                                     If KByteLen = 0 Then
                                         KByteLen = kb.b + 5
                                         KHeaderLen = 4
@@ -1098,9 +1098,9 @@ Public Class Form1
                                         KByteLen += 4
                                         KHeaderLen = 3
                                     End If
-                                    ReDim Preserve buffer2(KByteLen - 1)
-                                    buffer2(KByteIndex) = kb.b
-                                ElseIf buffer2(0) = &H55 Then 'flag tester present header
+                                    ReDim Preserve kFrame(KByteLen - 1)
+                                    kFrame(KByteIndex) = kb.b
+                                ElseIf kFrame(0) = &H55 Then 'flag tester present header
                                     ' A format byte without address bits, &H55 included, drops the
                                     ' frame. -1 becomes 0 after the increment below, so the next
                                     ' byte starts a new frame.
@@ -1110,30 +1110,30 @@ Public Class Form1
                                 End If
 
                             ElseIf KByteIndex = KByteLen - 1 Then
-                                buffer2(KByteIndex) = kb.b
+                                kFrame(KByteIndex) = kb.b
                                 ' The payload excludes header and checksum. 7 bytes with a 3-byte
                                 ' header leave 7 - 3 - 1 = 3.
-                                ReDim buffer3(KByteLen - KHeaderLen - 2)
-                                Array.Copy(buffer2, KHeaderLen, buffer3, 0, KByteLen - KHeaderLen - 1)
+                                ReDim payload(KByteLen - KHeaderLen - 2)
+                                Array.Copy(kFrame, KHeaderLen, payload, 0, KByteLen - KHeaderLen - 1)
                                 Currentitem.UseItemStyleForSubItems = False
-                                Currentitem.SubItems.Add(DiagSpyDecoder.Hexadecimal.ToHex(buffer3))
+                                Currentitem.SubItems.Add(DiagSpyDecoder.Hexadecimal.ToHex(payload))
                                 ' Source byte &HF1 marks a tester request, whose target is byte 1.
                                 ' Otherwise the row is an ECU reply sent from byte 2.
                                 ' DiagnosticRowHandler tells requests from replies only by these
                                 ' green/yellow Diag cells.
-                                If buffer2(2) = &HF1 Then
+                                If kFrame(2) = &HF1 Then
                                     Currentitem.SubItems(Me.timeDiag.Index).BackColor = Color.LightGreen
-                                    ecuId = buffer2(1)
+                                    ecuId = kFrame(1)
                                 Else
                                     Currentitem.SubItems(Me.timeDiag.Index).BackColor = Color.LightYellow
-                                    ecuId = buffer2(2)
+                                    ecuId = kFrame(2)
                                 End If
                                 Currentitem = Nothing
 
                                 'Display
                                 If Me.DiagTargets(ecuId) Is Nothing Then
                                     Dim ecuHref As String
-                                    ecuHref = Me.FindEcuHref(ecuId, buffer3)
+                                    ecuHref = Me.FindEcuHref(ecuId, payload)
                                     If Len(ecuHref) > 0 Then
                                         Dim xr As XmlTextReader = Me.OpenXmlReader(ecuHref)
                                         Dim xp As New XPathDocument(xr)
@@ -1153,7 +1153,7 @@ Public Class Form1
                                 End If
                                 KByteIndex = -1
                             Else
-                                buffer2(KByteIndex) = kb.b
+                                kFrame(KByteIndex) = kb.b
                             End If
                             KByteIndex += 1
                             With xset
@@ -1202,7 +1202,7 @@ Public Class Form1
                         ReDim ListItems(ResultSentLength + ResultReceivedLength - 1)
                         For i = 0 To tr.Events.Count - 1
                             ce = CType(tr.Events.Item(i), DiagSpyDecoder.TimedEvent)
-                            If ce.GetType Is t2 Then
+                            If ce.GetType Is canFrameType Then
                                 Dim cmf As DiagSpyDecoder.CANFRame
                                 cmf = CType(ce, DiagSpyDecoder.CANFRame)
                                 If cmf.id = dif.RId Or cmf.id = dif.XId Then
@@ -1220,13 +1220,13 @@ Public Class Form1
                                         End If
 
                                         .SubItems.Add(Hexadecimal.ToHex(cmf.data))
-                                        If c3 = 0 Then
+                                        If kwpBytesRead = 0 Then
                                             Currentitem = xset
-                                            ecuId2 = cmf.id
+                                            kwpFrameId = cmf.id
                                             ' In this framing the low 7 bits of byte 0 count the
                                             ' frames of the message, so CANBufferLen counts the
                                             ' frames still to come. From byte 1 on, a KWP header
-                                            ' follows, laid out as on the K line. c3 counts
+                                            ' follows, laid out as on the K line. kwpBytesRead counts
                                             ' collected bytes, and 0 means no message is open.
                                             CANBufferLen = (cmf.data(0) And &H7F) - 1
                                             KByteLen = cmf.data(1) And &H3F
@@ -1237,25 +1237,25 @@ Public Class Form1
                                                 KByteLen += 4
                                                 KHeaderLen = 3
                                             End If
-                                            ReDim buffer4(KByteLen - 1)
+                                            ReDim kwpFrame(KByteLen - 1)
                                             ' Copies from byte 1 up to KByteLen. An 8-byte frame
                                             ' gives at most 7 bytes.
-                                            c3 = Math.Min(cmf.data.Length - 1, KByteLen)
-                                            Array.Copy(cmf.data, 1, buffer4, 0, c3)
+                                            kwpBytesRead = Math.Min(cmf.data.Length - 1, KByteLen)
+                                            Array.Copy(cmf.data, 1, kwpFrame, 0, kwpBytesRead)
                                         Else
                                             xset.SubItems(1).BackColor = Color.LightGray
-                                            If cmf.id = ecuId2 Then
+                                            If cmf.id = kwpFrameId Then
                                                 CANBufferLen -= 1
                                                 ' Continuation frames on the same id append all
-                                                ' their bytes. Completion below needs c3 to equal
+                                                ' their bytes. Completion below needs kwpBytesRead to equal
                                                 ' KByteLen exactly.
-                                                Array.Copy(cmf.data, 0, buffer4, c3, cmf.data.Length)
-                                                c3 += cmf.data.Length
+                                                Array.Copy(cmf.data, 0, kwpFrame, kwpBytesRead, cmf.data.Length)
+                                                kwpBytesRead += cmf.data.Length
                                             End If
                                         End If
 
                                         'test if whole diag trame is decoded
-                                        If KByteLen <> 0 AndAlso c3 = KByteLen Then
+                                        If KByteLen <> 0 AndAlso kwpBytesRead = KByteLen Then
                                             ' A frame count that did not run down to 0 is
                                             ' reported, but the message is still decoded.
                                             If CANBufferLen <> 0 Then
@@ -1268,17 +1268,17 @@ Public Class Form1
                                             checksum = 0
                                             Dim chki As Integer
                                             For chki = 0 To KByteLen - 2
-                                                checksum += buffer4(chki)
+                                                checksum += kwpFrame(chki)
                                             Next
-                                            If (checksum And &HFF) <> buffer4(KByteLen - 1) Then
+                                            If (checksum And &HFF) <> kwpFrame(KByteLen - 1) Then
                                                 'checksum errors are not reported
                                             End If
-                                            ReDim buffer3(KByteLen - KHeaderLen - 2)
+                                            ReDim payload(KByteLen - KHeaderLen - 2)
 
-                                            Array.Copy(buffer4, KHeaderLen, buffer3, 0, KByteLen - KHeaderLen - 1)
+                                            Array.Copy(kwpFrame, KHeaderLen, payload, 0, KByteLen - KHeaderLen - 1)
                                             Currentitem.UseItemStyleForSubItems = False
-                                            Currentitem.SubItems.Add(DiagSpyDecoder.Hexadecimal.ToHex(buffer3))
-                                            If buffer4(2) = &HF1 Then
+                                            Currentitem.SubItems.Add(DiagSpyDecoder.Hexadecimal.ToHex(payload))
+                                            If kwpFrame(2) = &HF1 Then
                                                 Currentitem.SubItems(Me.timeDiag.Index).BackColor = Color.LightGreen
                                             Else
                                                 Currentitem.SubItems(Me.timeDiag.Index).BackColor = Color.LightYellow
@@ -1288,7 +1288,7 @@ Public Class Form1
                                             'Display
                                             If Me.DiagTargets(ecuId) Is Nothing Then
                                                 Dim ecuHref As String
-                                                ecuHref = Me.FindEcuHref(ecuId, buffer3)
+                                                ecuHref = Me.FindEcuHref(ecuId, payload)
                                                 If Len(ecuHref) > 0 Then
                                                     Dim xr As XmlTextReader = Me.OpenXmlReader(ecuHref)
                                                     Dim xp As New XPathDocument(xr)
@@ -1308,7 +1308,7 @@ Public Class Form1
 
                                             ' Reset so the next frame on either id opens a new
                                             ' message.
-                                            c3 = 0
+                                            kwpBytesRead = 0
                                             KByteLen = 0
                                         End If
                                     End With
@@ -1340,7 +1340,7 @@ Public Class Form1
                         ReDim ListItems(ResultSentLength + ResultReceivedLength - 1)
                         For i = 0 To tr.Events.Count - 1
                             ce = CType(tr.Events.Item(i), DiagSpyDecoder.TimedEvent)
-                            If ce.GetType Is t2 Then
+                            If ce.GetType Is canFrameType Then
                                 'Verif right frame
                                 Dim cmf As DiagSpyDecoder.CANFRame
                                 cmf = CType(ce, DiagSpyDecoder.CANFRame)
@@ -1367,9 +1367,9 @@ Public Class Form1
                                             ' its payload from byte 1.
                                             If (cmf.data(0) And &HF0) = 0 Then 'first trame
                                                 KByteLen = cmf.data(0) And &HF
-                                                ReDim buffer3(KByteLen - 1)
-                                                Array.Copy(cmf.data, 1, buffer3, 0, KByteLen)
-                                                .SubItems.Add(DiagSpyDecoder.Hexadecimal.ToHex(buffer3))
+                                                ReDim payload(KByteLen - 1)
+                                                Array.Copy(cmf.data, 1, payload, 0, KByteLen)
+                                                .SubItems.Add(DiagSpyDecoder.Hexadecimal.ToHex(payload))
 
                                                 If cmf.id = ddf.RId Then
                                                     .SubItems(Me.timeDiag.Index).BackColor = Color.LightYellow
@@ -1392,8 +1392,8 @@ Public Class Form1
                                                 ' 6) / 7). For 20 bytes, 14 remain after the first
                                                 ' frame, and 20 \ 7 = 2 frames.
                                                 KByteLen = ((cmf.data(0) And &HF) << 8) + cmf.data(1)
-                                                ReDim buffer3(KByteLen - 1)
-                                                Array.Copy(cmf.data, 2, buffer3, 0, 6)
+                                                ReDim payload(KByteLen - 1)
+                                                Array.Copy(cmf.data, 2, payload, 0, 6)
                                                 Currentitem = xset
                                                 CANBufferLen = KByteLen \ 7
                                                 KByteIndex = 6
@@ -1404,8 +1404,8 @@ Public Class Form1
                                                     ' still missing, so padding after the payload is
                                                     ' dropped. For 20 bytes, 6 + 7 are already in place,
                                                     ' so this frame copies 20 - 13 = 7.
-                                                    Array.Copy(cmf.data, 1, buffer3, KByteIndex, buffer3.Length - KByteIndex)
-                                                    Currentitem.SubItems.Add(DiagSpyDecoder.Hexadecimal.ToHex(buffer3))
+                                                    Array.Copy(cmf.data, 1, payload, KByteIndex, payload.Length - KByteIndex)
+                                                    Currentitem.SubItems.Add(DiagSpyDecoder.Hexadecimal.ToHex(payload))
                                                     If cmf.id = ddf.RId Then
                                                         Currentitem.SubItems(Me.timeDiag.Index).BackColor = Color.LightYellow
                                                     Else
@@ -1417,7 +1417,7 @@ Public Class Form1
                                                     ecuId = df1.Address
                                                     If Me.DiagTargets(ecuId) Is Nothing Then
                                                         Dim ecuHref As String
-                                                        ecuHref = Me.FindEcuHref(ecuId, buffer3)
+                                                        ecuHref = Me.FindEcuHref(ecuId, payload)
                                                         If Len(ecuHref) > 0 Then
                                                             Dim xr As XmlTextReader = Me.OpenXmlReader(ecuHref)
                                                             Dim xp As New XPathDocument(xr)
@@ -1432,7 +1432,7 @@ Public Class Form1
                                                         End If
                                                     End If
                                                 Else
-                                                    Array.Copy(cmf.data, 1, buffer3, KByteIndex, 7)
+                                                    Array.Copy(cmf.data, 1, payload, KByteIndex, 7)
                                                     KByteIndex += 7
                                                 End If
                                                 .SubItems(Me.timedata.Index).BackColor = Color.LightGray
@@ -1468,7 +1468,7 @@ Public Class Form1
                         ReDim ListItems(CInt(.SubItems(IdCount.Index).Text) - 1)
                         For i = 0 To tr.Events.Count - 1
                             ce = CType(tr.Events.Item(i), DiagSpyDecoder.TimedEvent)
-                            If ce.GetType Is t2 Then
+                            If ce.GetType Is canFrameType Then
                                 Dim cmf As DiagSpyDecoder.CANFRame
                                 cmf = CType(ce, DiagSpyDecoder.CANFRame)
                                 If cmf.id = j Then
