@@ -316,12 +316,12 @@ Public Class Form1
         End If
         While xit.MoveNext
             Dim xpn As XPath.XPathNavigator
-            Dim Namn As String
+            Dim itemName As String
             xpn = xit.Current
-            Namn = CStr(xpn.Evaluate("string(@Name)"))
+            itemName = CStr(xpn.Evaluate("string(@Name)"))
             ' A failing Add is reported and the remaining items still load.
             Try
-                res.Add(Namn, xpn)
+                res.Add(itemName, xpn)
             Catch ex As Exception
                 MsgBox(ex.ToString())
             End Try
@@ -630,18 +630,18 @@ Public Class Form1
                     If .SubItems(Me.timeDiag.Index).BackColor.Equals(Color.LightGreen) Then
                         Dim sentHex As String
                         Dim ecuWhere As String
-                        Dim subItems3 As XPathNodeIterator
+                        Dim matches As XPathNodeIterator
                         sentHex = Hexadecimal.ToHex(b)
                         ' local-name() ignores XML namespaces. SentBytes must match the hex text
                         ' exactly, so the bytes are rebuilt with Hexadecimal.ToHex rather than
                         ' taken from the cell.
                         ecuWhere = String.Format("/*/*/*[local-name()='Requests']/*[local-name()='Request']/*[local-name()='Sent'][*[local-name()='SentBytes']/text()='{0}']", sentHex)
 
-                        subItems3 = Me.DiagTarget.Select(ecuWhere)
-                        If subItems3.MoveNext Then
+                        matches = Me.DiagTarget.Select(ecuWhere)
+                        If matches.MoveNext Then
                             'We have a match
                             Dim messageName As String
-                            With subItems3.Current
+                            With matches.Current
                                 messageName = CStr(.Evaluate("string(../@Name)"))
                                 Me.SetDataFormats(.Select("*[local-name()='DataItem']"))
                                 Me.Text = String.Format("Diag Spy Decoder -{0}- Sent", messageName)
@@ -666,17 +666,17 @@ Public Class Form1
                             rsp = Hexadecimal.FromHex(Me.ListViewRaw.Items.Item(i).SubItems(Me.timeDiag.Index).Text)
                             Dim respHex As String
                             Dim ecuWhere As String
-                            Dim subItems3 As XPathNodeIterator
+                            Dim matches As XPathNodeIterator
                             respHex = Hexadecimal.ToHex(rsp)
                             ' Finds the Sent entry for the request bytes and steps to its Received
                             ' sibling, whose DataItems describe the reply.
                             ecuWhere = String.Format("/*/*/*[local-name()='Requests']/*[local-name()='Request']/*[local-name()='Sent'][*[local-name()='SentBytes']/text()='{0}']/../*[local-name()='Received']", respHex)
 
-                            subItems3 = Me.DiagTarget.Select(ecuWhere)
-                            If subItems3.MoveNext Then
+                            matches = Me.DiagTarget.Select(ecuWhere)
+                            If matches.MoveNext Then
                                 'We have a match
                                 Dim messageName As String
-                                With subItems3.Current
+                                With matches.Current
                                     messageName = CStr(.Evaluate("string(../@Name)"))
                                     Me.SetDataFormats(.Select("*[local-name()='DataItem']"))
                                     Me.Text = String.Format("Diag Spy Decoder -{0}- Received", messageName)
