@@ -67,7 +67,7 @@ Public Class Form1
     Private listViewDecodeSortCol As Integer
     Private listViewDecodeSortOrder As Boolean
     ' True while the raw list holds the frames of a plain CAN message, whose rows
-    ' MessagetSetRowHandler decodes.
+    ' MessageSetRowHandler decodes.
     Private RawRowsAreMessageSet As Boolean
 
     Private Function OpenXmlReader(ByVal url As String) As XmlTextReader
@@ -721,7 +721,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub MessagetSetRowHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MessageSetRowHandler(ByVal sender As Object, ByVal e As System.EventArgs)
         If ListViewRaw.SelectedItems.Count = 0 Then
             Exit Sub
         End If
@@ -986,7 +986,7 @@ Public Class Form1
         ' handler that is not attached does nothing. Adding a second one would run the decoder
         ' twice per selection.
         RemoveHandler ListViewRaw.SelectedIndexChanged, AddressOf DiagnosticRowHandler
-        RemoveHandler ListViewRaw.SelectedIndexChanged, AddressOf MessagetSetRowHandler
+        RemoveHandler ListViewRaw.SelectedIndexChanged, AddressOf MessageSetRowHandler
         Me.RawRowsAreMessageSet = False
         Me.ListViewRaw.BeginUpdate()
         Me.ListViewRaw.Items.Clear()
@@ -1460,7 +1460,7 @@ Public Class Form1
                             CANBufferLen = 0
                         End If
                     Else
-                        AddHandler Me.ListViewRaw.SelectedIndexChanged, AddressOf MessagetSetRowHandler
+                        AddHandler Me.ListViewRaw.SelectedIndexChanged, AddressOf MessageSetRowHandler
                         Me.RawRowsAreMessageSet = True
                         Me.SetCANDataFormat(j) 'Use name of canmessage as frame
                         itemIndex = 0
@@ -1516,7 +1516,7 @@ Public Class Form1
                 Case Keys.A
                     Me.ListViewRaw.BeginUpdate()
                     Dim rowHandler As EventHandler = AddressOf DiagnosticRowHandler
-                    If Me.RawRowsAreMessageSet Then rowHandler = AddressOf MessagetSetRowHandler
+                    If Me.RawRowsAreMessageSet Then rowHandler = AddressOf MessageSetRowHandler
                     RemoveHandler ListViewRaw.SelectedIndexChanged, rowHandler
                     ' The row handler is detached while selecting all, so the decoder does not run
                     ' once per row. The same handler is attached again afterwards.
