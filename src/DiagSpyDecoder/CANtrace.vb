@@ -18,10 +18,10 @@ Public Class CANMessageSet
             ' SentBytes is read as hexadecimal, e.g. "1A2B" gives 6699. More than eight digits
             ' would overflow the Integer key and can be no CAN id, so such a request is not added.
             If Len(sb) > 8 Then Continue While
-            Dim bytes As Integer = CInt(Val("&H" + sb))
+            Dim id As Integer = CInt(Val("&H" + sb))
             ' Hashtable.Add throws on a duplicate key, so two requests with the same sent bytes
             ' stop this constructor.
-            Add(bytes, n)
+            Add(id, n)
 		End While
 	End Sub
 
