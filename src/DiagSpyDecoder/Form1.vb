@@ -1243,7 +1243,7 @@ Public Class Form1
                                             kwpBytesRead = Math.Min(cmf.data.Length - 1, KByteLen)
                                             Array.Copy(cmf.data, 1, kwpFrame, 0, kwpBytesRead)
                                         Else
-                                            xset.SubItems(1).BackColor = Color.LightGray
+                                            xset.SubItems(Me.timedata.Index).BackColor = Color.LightGray
                                             If cmf.id = kwpFrameId Then
                                                 CANBufferLen -= 1
                                                 ' Continuation frames on the same id append all
