@@ -96,8 +96,8 @@ Public Class DiagOnCANAddressing
 	Public Sub New(ByVal xit As System.Xml.XPath.XPathNodeIterator)
 		While xit.MoveNext
 			Dim nvg As System.Xml.XPath.XPathNavigator = xit.Current
-            Dim xname As String = ""
-            Dim rname As String = ""
+            Dim xidText As String = ""
+            Dim ridText As String = ""
 			Dim xid As Integer = 0
             Dim rid As Integer = 0
 			Dim a As Byte = 0
@@ -106,12 +106,12 @@ Public Class DiagOnCANAddressing
 			' the Try blocks below.
 			a = CByte(nvg.Evaluate("number(@Address)"))
 			n = CStr(nvg.Evaluate("string(@Name)"))
-			xname = CStr(nvg.Evaluate("string(*[local-name()='XId']/text())"))
-			rname = CStr(nvg.Evaluate("string(*[local-name()='RId']/text())"))
+			xidText = CStr(nvg.Evaluate("string(*[local-name()='XId']/text())"))
+			ridText = CStr(nvg.Evaluate("string(*[local-name()='RId']/text())"))
 			' An empty XId or RId leaves the id at 0, and 0 means "absent": it is not registered
 			' below.
-			If Len(xname) Then xid = CInt(xname)
-			If Len(rname) Then rid = CInt(rname)
+			If Len(xidText) Then xid = CInt(xidText)
+			If Len(ridText) Then rid = CInt(ridText)
 			' XIds and RIds share table h, so a repeated id, or an RId equal to an earlier XId,
 			' makes Add throw. The first record stays and the clash is only reported. Each Add has
 			' its own Try so that one clash does not skip the other registrations.
