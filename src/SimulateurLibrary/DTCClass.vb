@@ -62,18 +62,18 @@ Public Class DTCClass
     End Function
 
     Public Function getDTCValue() As Integer()
-        Dim numArray As Integer() = New Integer(Me.DTCList.Keys.Count - 1) {}
+        Dim values As Integer() = New Integer(Me.DTCList.Keys.Count - 1) {}
         Dim index As Integer = 0
         ' A record without a "FirstDTC" data leaves 0 at its index. The array order follows
         ' the Hashtable's enumeration order.
         For Each dtcData As datas In Me.DTCList.Values
             Dim firstData As data = dtcData.findDataByName("FirstDTC")
             If firstData IsNot Nothing Then
-                numArray(index) = firstData.getValue()
+                values(index) = firstData.getValue()
             End If
             index += 1
         Next
-        Return numArray
+        Return values
     End Function
 
     Public ReadOnly Property keys() As IEnumerable
@@ -157,61 +157,61 @@ Public Class DTCClass
     Public Sub udpateDtcDataPosition(ByVal Dataname As String, ByVal dataChanged As data, ByVal dfirstbyte As Integer, ByVal dlen As Integer, ByVal doffset As Integer, ByVal DTCList As datas)
         Dim positionItems As DataPositionItems = Me.ParentReq.getDatapos()
         Dim hashtable As New Hashtable()
-        Dim dataPositionItem1 As DataPositionItem = positionItems.ItemName(Dataname)
+        Dim changedPosition As DataPositionItem = positionItems.ItemName(Dataname)
         ' Only values of 7 bits or fewer share a byte with other values; wider ones change
         ' nothing here.
-        If dataPositionItem1.data.NumberBits > 7 Then
+        If changedPosition.data.NumberBits > 7 Then
             Return
         End If
-        For Each dataPositionItem2 As DataPositionItem In positionItems
-            If dataPositionItem2.dataName <> Dataname And dataPositionItem2.StartOctet = 5 Then
-                If dataPositionItem2.StartBit + dataPositionItem2.data.NumberBits <= dataPositionItem1.StartBit + dataPositionItem1.data.NumberBits Then
-                    If Not (dataPositionItem2.StartBit < dataPositionItem1.StartBit And dataPositionItem2.data.NumberBits + dataPositionItem2.StartBit < dataPositionItem1.StartBit + dataPositionItem1.data.NumberBits) Then
-                        Dim packageMask As DataMask = Me.ParentReq.findDataMask(dataPositionItem2.dataName)
+        For Each otherPosition As DataPositionItem In positionItems
+            If otherPosition.dataName <> Dataname And otherPosition.StartOctet = 5 Then
+                If otherPosition.StartBit + otherPosition.data.NumberBits <= changedPosition.StartBit + changedPosition.data.NumberBits Then
+                    If Not (otherPosition.StartBit < changedPosition.StartBit And otherPosition.data.NumberBits + otherPosition.StartBit < changedPosition.StartBit + changedPosition.data.NumberBits) Then
+                        Dim packageMask As DataMask = Me.ParentReq.findDataMask(otherPosition.dataName)
                         ' Every byte the item spans is filled with the changed value. CByte
                         ' throws if that value is outside 0..255.
-                        Dim buffer As Byte() = New Byte(Requete.byteCount(dataPositionItem2.data.NumberBits, dataPositionItem2.StartBit) - 1) {}
-                        Dim index1 As Integer = dataPositionItem2.StartOctet - 1
-                        Dim index2 As Integer = dataPositionItem2.StartOctet - 1 + Requete.byteCount(dataPositionItem2.data.NumberBits, dataPositionItem2.StartBit) - 1
+                        Dim buffer As Byte() = New Byte(Requete.byteCount(otherPosition.data.NumberBits, otherPosition.StartBit) - 1) {}
+                        Dim index1 As Integer = otherPosition.StartOctet - 1
+                        Dim index2 As Integer = otherPosition.StartOctet - 1 + Requete.byteCount(otherPosition.data.NumberBits, otherPosition.StartBit) - 1
                         For index3 As Integer = index1 To index2
-                            buffer(index3 - (dataPositionItem2.StartOctet - 1)) = CByte(dataChanged.getValue())
+                            buffer(index3 - (otherPosition.StartOctet - 1)) = CByte(dataChanged.getValue())
                         Next
                         Dim mode As EndianMode
-                        If Not dataPositionItem2.LittleEndian Then
+                        If Not otherPosition.LittleEndian Then
                             mode = EndianMode.Big
                         Else
                             mode = EndianMode.Little
-                            If Not dataPositionItem2.data.numerique Then
+                            If Not otherPosition.data.numerique Then
                                 Array.Reverse(buffer)
                             End If
                         End If
-                        If dataPositionItem2.data.numerique Then
-                            Dim num As Integer = New NumericDataFormat(dataPositionItem2.StartBit, dataPositionItem2.data.NumberBits, mode, dataPositionItem2.data.Signe).ToInt(buffer)
+                        If otherPosition.data.numerique Then
+                            Dim value As Integer = New NumericDataFormat(otherPosition.StartBit, otherPosition.data.NumberBits, mode, otherPosition.data.Signe).ToInt(buffer)
                             ' Names listed in ModiedDatainList keep their own value, and
                             ' nothing is written while the stored table is empty.
-                            If DTCList IsNot Nothing AndAlso (Not Me.ModiedDatainList.Contains(dataPositionItem2.dataName) And Me.DTCList.Count > 0) Then
-                                DTCList.findDataByName(dataPositionItem2.dataName).setValue(num)
+                            If DTCList IsNot Nothing AndAlso (Not Me.ModiedDatainList.Contains(otherPosition.dataName) And Me.DTCList.Count > 0) Then
+                                DTCList.findDataByName(otherPosition.dataName).setValue(value)
                             End If
-                            If Not Me.isDatainListDataChanged(dataPositionItem2.dataName) Then
-                                Me.listdatachanged.Add(New DataChange(dataPositionItem2.dataName, num))
+                            If Not Me.isDatainListDataChanged(otherPosition.dataName) Then
+                                Me.listdatachanged.Add(New DataChange(otherPosition.dataName, value))
                             End If
                         Else
-                            Dim str As String = New AsciiDataFormat(0, CInt(dataPositionItem2.data.NumberBits / 8)).Text(buffer)
-                            If Not dataPositionItem2.data.Ascii Then
-                                str = ""
+                            Dim text As String = New AsciiDataFormat(0, CInt(otherPosition.data.NumberBits / 8)).Text(buffer)
+                            If Not otherPosition.data.Ascii Then
+                                text = ""
                                 Dim index3 As Integer = 0
                                 Dim index4 As Integer = buffer.Length - 1
                                 For index5 As Integer = index3 To index4
                                     ' Each byte is written as two hex digits, for example 5
                                     ' becomes "05" and 26 becomes "1A".
-                                    str = str & buffer(index5).ToString("X2")
+                                    text = text & buffer(index5).ToString("X2")
                                 Next
                             End If
-                            If Not dataPositionItem2.data.Ascii And str.Length Mod 2 <> 0 Then
-                                str &= "0"
+                            If Not otherPosition.data.Ascii And text.Length Mod 2 <> 0 Then
+                                text &= "0"
                             End If
-                            If DTCList IsNot Nothing Then DTCList.findDataByName(dataPositionItem2.dataName).setText(str)
-                            Me.DataListe.Add(New DataChange(dataPositionItem2.dataName, str))
+                            If DTCList IsNot Nothing Then DTCList.findDataByName(otherPosition.dataName).setText(text)
+                            Me.DataListe.Add(New DataChange(otherPosition.dataName, text))
                         End If
                     End If
                 End If
@@ -231,17 +231,17 @@ Public Class DTCClass
     End Function
 
     Public Function exportDtctoList() As ArrayList
-        Dim arrayList1 As New ArrayList()
+        Dim records As New ArrayList()
         ' Produces one inner list per record, holding one ExportDtc (name, value, text) for
         ' each of its data.
         For Each dtcData As datas In Me.DTCList.Values
-            Dim arrayList2 As New ArrayList()
+            Dim recordData As New ArrayList()
             For Each item As data In dtcData.Values()
                 Dim exportDtc As New ExportDtc(item.dataName, item.getValue(), item.getText())
-                arrayList2.Add(exportDtc)
+                recordData.Add(exportDtc)
             Next
-            arrayList1.Add(arrayList2)
+            records.Add(recordData)
         Next
-        Return arrayList1
+        Return records
     End Function
 End Class
