@@ -138,16 +138,15 @@ Public Class DTCClass
     End Function
 
     Public Function getKeyBydtcList(ByVal value As datas) As Integer
-        Dim num As Integer
         Dim enumerator As IDictionaryEnumerator = Me.DTCList.GetEnumerator()
         enumerator.Reset()
         While enumerator.MoveNext()
-            If CType(enumerator.Value, datas) Is value Then
+            If enumerator.Value Is value Then
                 Return CInt(enumerator.Key)
             End If
         End While
         ' Keys start at 1, so 0 means the record was not found.
-        Return num
+        Return 0
     End Function
 
     ''' <summary>
@@ -156,7 +155,6 @@ Public Class DTCClass
     ''' </summary>
     Public Sub udpateDtcDataPosition(ByVal Dataname As String, ByVal dataChanged As data, ByVal dfirstbyte As Integer, ByVal dlen As Integer, ByVal doffset As Integer, ByVal DTCList As datas)
         Dim positionItems As DataPositionItems = Me.ParentReq.getDatapos()
-        Dim hashtable As New Hashtable()
         Dim changedPosition As DataPositionItem = positionItems.ItemName(Dataname)
         ' Only values of 7 bits or fewer share a byte with other values; wider ones change
         ' nothing here.
@@ -167,14 +165,11 @@ Public Class DTCClass
             If otherPosition.dataName <> Dataname And otherPosition.StartOctet = 5 Then
                 If otherPosition.StartBit + otherPosition.data.NumberBits <= changedPosition.StartBit + changedPosition.data.NumberBits Then
                     If Not (otherPosition.StartBit < changedPosition.StartBit And otherPosition.data.NumberBits + otherPosition.StartBit < changedPosition.StartBit + changedPosition.data.NumberBits) Then
-                        Dim packageMask As DataMask = Me.ParentReq.findDataMask(otherPosition.dataName)
                         ' Every byte the item spans is filled with the changed value. CByte
                         ' throws if that value is outside 0..255.
                         Dim buffer As Byte() = New Byte(Requete.byteCount(otherPosition.data.NumberBits, otherPosition.StartBit) - 1) {}
-                        Dim index1 As Integer = otherPosition.StartOctet - 1
-                        Dim index2 As Integer = otherPosition.StartOctet - 1 + Requete.byteCount(otherPosition.data.NumberBits, otherPosition.StartBit) - 1
-                        For index3 As Integer = index1 To index2
-                            buffer(index3 - (otherPosition.StartOctet - 1)) = CByte(dataChanged.getValue())
+                        For index As Integer = otherPosition.StartOctet - 1 To otherPosition.StartOctet - 1 + Requete.byteCount(otherPosition.data.NumberBits, otherPosition.StartBit) - 1
+                            buffer(index - (otherPosition.StartOctet - 1)) = CByte(dataChanged.getValue())
                         Next
                         Dim mode As EndianMode
                         If Not otherPosition.LittleEndian Then
@@ -199,12 +194,10 @@ Public Class DTCClass
                             Dim text As String = New AsciiDataFormat(0, CInt(otherPosition.data.NumberBits / 8)).Text(buffer)
                             If Not otherPosition.data.Ascii Then
                                 text = ""
-                                Dim index3 As Integer = 0
-                                Dim index4 As Integer = buffer.Length - 1
-                                For index5 As Integer = index3 To index4
+                                For index As Integer = 0 To buffer.Length - 1
                                     ' Each byte is written as two hex digits, for example 5
                                     ' becomes "05" and 26 becomes "1A".
-                                    text = text & buffer(index5).ToString("X2")
+                                    text = text & buffer(index).ToString("X2")
                                 Next
                             End If
                             If Not otherPosition.data.Ascii And text.Length Mod 2 <> 0 Then
@@ -237,8 +230,7 @@ Public Class DTCClass
         For Each dtcData As datas In Me.DTCList.Values
             Dim recordData As New ArrayList()
             For Each item As data In dtcData.Values()
-                Dim exportDtc As New ExportDtc(item.dataName, item.getValue(), item.getText())
-                recordData.Add(exportDtc)
+                recordData.Add(New ExportDtc(item.dataName, item.getValue(), item.getText()))
             Next
             records.Add(recordData)
         Next
