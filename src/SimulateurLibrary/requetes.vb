@@ -62,17 +62,12 @@ Public Class Requetes
 
     Default Public ReadOnly Property item(ByVal iIndex As Integer) As Requete
         Get
-            Dim rReturnObject As Requete
-            rReturnObject = CType(CollRequete.Item(iIndex), Requete)
-
-            Return rReturnObject
+            Return CType(CollRequete.Item(iIndex), Requete)
         End Get
     End Property
 
     Function GetEnumerator() As System.Collections.IEnumerator
-        Dim Obj As System.Collections.IEnumerator
-        Obj = CollRequete.GetEnumerator
-        Return Obj
+        Return CollRequete.GetEnumerator
     End Function
 
     Function FindRequestText(ByVal fctRequest() As Byte) As String
