@@ -72,26 +72,26 @@ Public Class Requetes
 
     Function FindRequestText(ByVal fctRequest() As Byte) As String
         Dim r As Requete
-        Dim fctRequestMask() As Byte
-        Dim x() As Byte
+        Dim storedMasked() As Byte
+        Dim receivedMasked() As Byte
         Dim byteCounter As Integer
 
         For Each r In CollRequete
             ' ReDim takes an upper bound, so each buffer holds one byte more than the received
             ' data.
-            ReDim fctRequestMask(fctRequest.Length)
-            ReDim x(fctRequest.Length)
+            ReDim storedMasked(fctRequest.Length)
+            ReDim receivedMasked(fctRequest.Length)
 
             ' Bytes past the request's own length stay zero in both arrays, so only the first
             ' r.requete.Length bytes decide a match. The received data must be at least that long.
             ' Example: mask FF 00, stored 21 80, received 21 55 gives 21 00 on both sides, so it
             ' matches.
             For byteCounter = 0 To r.requete.Length - 1
-                x(byteCounter) = CByte(fctRequest(byteCounter) And r.getMask(byteCounter))
-                fctRequestMask(byteCounter) = CByte(r.requete(byteCounter) And r.getMask(byteCounter))
+                receivedMasked(byteCounter) = CByte(fctRequest(byteCounter) And r.getMask(byteCounter))
+                storedMasked(byteCounter) = CByte(r.requete(byteCounter) And r.getMask(byteCounter))
             Next
 
-            If (x.SequenceEqual(fctRequestMask)) Then
+            If (receivedMasked.SequenceEqual(storedMasked)) Then
                 Return r.Nom
             End If
         Next
@@ -99,22 +99,22 @@ Public Class Requetes
 
     Function FindRequest(ByVal fctRequest() As Byte) As Requete
         Dim r As Requete
-        Dim fctRequestMask() As Byte
-        Dim x() As Byte
+        Dim storedMasked() As Byte
+        Dim receivedMasked() As Byte
         Dim byteCounter As Integer
 
         ' The first match in list order wins. Nothing is returned when no request matches.
         For Each r In CollRequete
             If r.requete.Length > fctRequest.Length Then Continue For ' a shorter request cannot match
-            ReDim fctRequestMask(fctRequest.Length)
-            ReDim x(fctRequest.Length)
+            ReDim storedMasked(fctRequest.Length)
+            ReDim receivedMasked(fctRequest.Length)
 
             For byteCounter = 0 To r.requete.Length - 1
-                x(byteCounter) = CByte(fctRequest(byteCounter) And r.getMask(byteCounter))
-                fctRequestMask(byteCounter) = CByte(r.requete(byteCounter) And r.getMask(byteCounter))
+                receivedMasked(byteCounter) = CByte(fctRequest(byteCounter) And r.getMask(byteCounter))
+                storedMasked(byteCounter) = CByte(r.requete(byteCounter) And r.getMask(byteCounter))
             Next
 
-            If (x.SequenceEqual(fctRequestMask)) Then
+            If (receivedMasked.SequenceEqual(storedMasked)) Then
                 Return r
             End If
         Next
@@ -124,7 +124,7 @@ Public Class Requetes
 
         'Pour trouver la vraie requete VIN, on vérifie bytePosition[0] et byte[1]
         Dim rq As Requete
-        Dim Str() As Byte = New Byte() {&H21, &H80}
+        Dim vinRequest() As Byte = New Byte() {&H21, &H80}
         Dim rqWithMask(), Rqfunc() As Byte
 
         Dim j As Integer
@@ -133,14 +133,14 @@ Public Class Requetes
         For Each rq In CollRequete
 
 
-            ReDim rqWithMask(Str.Length - 1)
-            ReDim Rqfunc(Str.Length - 1)
+            ReDim rqWithMask(vinRequest.Length - 1)
+            ReDim Rqfunc(vinRequest.Length - 1)
 
             'on verifie que seules les requetes VIN sont comparées
             If rq.requete.Length < 3 Then
 
                 For j = 0 To rq.requete.Length - 1
-                    Rqfunc(j) = CByte(Str(j) And rq.getMask(j))
+                    Rqfunc(j) = CByte(vinRequest(j) And rq.getMask(j))
                     rqWithMask(j) = CByte(rq.requete(j) And rq.getMask(j))
                 Next
 
@@ -156,23 +156,23 @@ Public Class Requetes
     Function isRequestByByteExist(ByVal fctRequest() As Byte, ByVal mask() As Byte, ByVal name As String) As Boolean
         Dim b As Boolean
         Dim r As Requete
-        Dim fctRequestMask() As Byte
-        Dim x() As Byte
+        Dim storedMasked() As Byte
+        Dim receivedMasked() As Byte
         Dim byteCounter As Integer
 
         For Each r In CollRequete
             b = False
-            ReDim fctRequestMask(fctRequest.Length)
-            ReDim x(fctRequest.Length)
+            ReDim storedMasked(fctRequest.Length)
+            ReDim receivedMasked(fctRequest.Length)
 
             ' The incoming bytes use the caller's mask, while each stored request uses its own
             ' mask. Requests of another length, or with the same name, are never counted.
             If (r.requete.Length = fctRequest.Length And r.Nom <> name) Then
                 b = True
                 For byteCounter = 0 To r.requete.Length - 1
-                    x(byteCounter) = CByte(fctRequest(byteCounter) And mask(byteCounter))
-                    fctRequestMask(byteCounter) = CByte(r.requete(byteCounter) And r.getMask(byteCounter))
-                    If x(byteCounter) <> fctRequestMask(byteCounter) Then
+                    receivedMasked(byteCounter) = CByte(fctRequest(byteCounter) And mask(byteCounter))
+                    storedMasked(byteCounter) = CByte(r.requete(byteCounter) And r.getMask(byteCounter))
+                    If receivedMasked(byteCounter) <> storedMasked(byteCounter) Then
                         b = False
                         Exit For
                     End If
