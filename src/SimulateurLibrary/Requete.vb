@@ -143,8 +143,7 @@ Public Class Requete
     End Sub
 
     Public Function getCodeService() As Byte
-        Dim cmdnum As Byte = requete.GetValue(0)
-        Return cmdnum
+        Return requete(0)
     End Function
     Public Function CreateMask() As Byte()
         ' Mask bits start at 1, and only the bits used by parameters are cleared, so a 0 bit marks
@@ -861,7 +860,6 @@ Public Class Requete
                     Dim dataval As New AsciiDataFormat(0, CInt(itm.data.NumberBits / 8))
                     Dim newvalue As String = dataval.Text(Octet_byte)
                     If Not itm.data.Ascii Then
-                        newvalue = ""
                         newvalue = Fonction.byteToString(Octet_byte)
                         If newvalue.Length Mod 2 <> 0 Then newvalue = newvalue.Insert(0, "0")
                     End If
