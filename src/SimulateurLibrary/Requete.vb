@@ -618,11 +618,11 @@ Public Class Requete
     End Function
     Function getValueByByte(ByVal NumberBits As Short, ByVal value As Integer, ByVal signed As Boolean) As Byte()
 
-        Dim Numerofbits() As Byte
+        Dim valueBytes() As Byte
         If (NumberBits Mod 8 = 0) Then
-            ReDim Numerofbits((NumberBits \ 8) - 1)
+            ReDim valueBytes((NumberBits \ 8) - 1)
         Else
-            ReDim Numerofbits(NumberBits \ 8)
+            ReDim valueBytes(NumberBits \ 8)
         End If
         ' Hex of a negative Integer gives eight digits in two's complement; for example, -1 gives
         ' FFFFFFFF.
@@ -631,16 +631,16 @@ Public Class Requete
         While Hexstring.Length Mod 2 <> 0
             Hexstring = "0" & New String(Hexstring)
         End While
-        While Hexstring.Length < (Numerofbits.Length * 2)
+        While Hexstring.Length < (valueBytes.Length * 2)
             Hexstring = "00" & New String(Hexstring)
         End While
         ' For signed data only the last 2 * byte count digits are kept, so -1 in 8 bits becomes
         ' FF. Unsigned values must fit the field, or the loop below writes past the end of
-        ' Numerofbits.
+        ' valueBytes.
         If signed Then
-            Dim Loc_hexstring((Numerofbits.Length * 2) - 1) As Char
+            Dim Loc_hexstring((valueBytes.Length * 2) - 1) As Char
             i = 0
-            For idx As Integer = Hexstring.Length - (Numerofbits.Length * 2) To Hexstring.Length - 1
+            For idx As Integer = Hexstring.Length - (valueBytes.Length * 2) To Hexstring.Length - 1
                 Loc_hexstring(i) = Hexstring(idx)
                 i += 1
             Next
@@ -649,29 +649,29 @@ Public Class Requete
 
         ' Bytes come out most significant first; for example, 1234 hex in 16 bits gives 12 34.
         For i = 0 To Hexstring.Length - 1 Step 2
-            Numerofbits(i / 2) = data.stringToHex(Hexstring(i).ToString & Hexstring(i + 1).ToString)
+            valueBytes(i / 2) = data.stringToHex(Hexstring(i).ToString & Hexstring(i + 1).ToString)
         Next
-        Return Numerofbits
+        Return valueBytes
 
     End Function
 
     Function getBytebyAscii(ByVal StringDef As String, ByVal dlen As Integer, ByVal doffset As Integer) As Byte()
-        Dim Numerofbyte() As Byte
+        Dim textBytes() As Byte
         Dim i As Integer
         Dim TotalByneeded As Integer = byteCount(dlen, doffset)
-        ReDim Numerofbyte(TotalByneeded - 1)
+        ReDim textBytes(TotalByneeded - 1)
         ' With no offset, the text fills the bytes from the left, extra characters are dropped,
         ' and the rest is padded with spaces (20 hex).
         If doffset = 0 Then
             Try
                 For i = 0 To StringDef.Length - 1
-                    If i < Numerofbyte.Length Then
-                        Numerofbyte(i) = Asc(StringDef.Chars(i))
+                    If i < textBytes.Length Then
+                        textBytes(i) = Asc(StringDef.Chars(i))
                     End If
                 Next
                 ''' Adjust data with space
-                For i = StringDef.Length To UBound(Numerofbyte)
-                    Numerofbyte(i) = &H20
+                For i = StringDef.Length To UBound(textBytes)
+                    textBytes(i) = &H20
                 Next
             Catch
                 MsgBox("Error on Data Ascii please  contact assistance")
@@ -680,15 +680,15 @@ Public Class Requete
             ' With an offset, the array is one byte smaller than byteCount; for example, start bit
             ' 4 and 16 bits give 3 counted bytes and a 2-byte array. Text that is too long ends up
             ' in the Catch.
-            ReDim Numerofbyte(TotalByneeded - 2)
+            ReDim textBytes(TotalByneeded - 2)
             Try
                 For i = 0 To StringDef.Length - 1
-                    Numerofbyte(i) = Asc(StringDef.Chars(i))
+                    textBytes(i) = Asc(StringDef.Chars(i))
                 Next
                 ''' Adjust data with space
                 If TotalByneeded > StringDef.Length Then
-                    For i = StringDef.Length To UBound(Numerofbyte)
-                        Numerofbyte(i) = &H20
+                    For i = StringDef.Length To UBound(textBytes)
+                        textBytes(i) = &H20
                     Next
                 End If
             Catch
@@ -696,34 +696,34 @@ Public Class Requete
             End Try
 
         End If
-        Return Numerofbyte
+        Return textBytes
     End Function
     Function getBytebyBcd(ByVal StringDef As String, ByVal dlen As Integer, ByVal doffset As Integer) As Byte()
 
 
-        Dim Numerofbyte() As Byte
+        Dim textBytes() As Byte
         Dim TotalByneeded As Integer = byteCount(dlen, doffset)
 
         Dim i As Integer
-        ReDim Numerofbyte(TotalByneeded - 1)
+        ReDim textBytes(TotalByneeded - 1)
         ' Each pair of characters is read as one hex byte, and odd-length text is padded on the
         ' right, so "123" gives 12 30. Remaining bytes stay 0.
         If StringDef.Length Mod 2 <> 0 Then StringDef += "0"
         Try
             Dim byteindex As Integer = 0
             For i = 1 To StringDef.Length Step 2
-                Numerofbyte(byteindex) = CByte("&h" & Mid(StringDef, i, 2))
+                textBytes(byteindex) = CByte("&h" & Mid(StringDef, i, 2))
                 byteindex += 1
             Next
             For i = byteindex To TotalByneeded - 1
-                Numerofbyte(i) = &H0
+                textBytes(i) = &H0
             Next
         Catch
             ' Bad digits or text that is too long are logged, and the bytes filled so far are
             ' returned.
             Fonction.WriteTextToFile("Error with Hexa/BCD Data", "Function : " & Parent.name & ",request : " & Me.Nom, True)
         End Try
-        Return Numerofbyte
+        Return textBytes
     End Function
     ''' <summary>
     ''' This is the ceiling of (offset + bits) / 8: 3 + 10 gives 2, 0 + 16 gives 2, and 4 + 16 gives
