@@ -70,7 +70,7 @@ Public Class DataModification
                 Dim newItem As New ListViewItem
                 newItem.Text = DataListeItem.libelle
                 newItem.SubItems.Add(DataListeItem.Valeur.ToString)
-                newItem.SubItems.Add(Hex(DataListeItem.Valeur).ToString)
+                newItem.SubItems.Add(Hex(DataListeItem.Valeur))
                 ' ListView5_Click reads the data back from this Tag.
                 newItem.Tag = mvar_data
                 ListView5.Items.Add(newItem)
@@ -138,7 +138,7 @@ Public Class DataModification
             AsciicodeChar.Visible = isAscii
             Label17.Visible = isAscii
             ' A byte count that is not whole shows as a fraction, for example 1.5 for 12 bits.
-            Lbl_Byte.Text = (CDbl(mvar_data.NumberBits / 8)).ToString
+            Lbl_Byte.Text = (mvar_data.NumberBits / 8).ToString
             If isAscii Then
                 ' In ASCII mode, one character per byte, and two hex digits per character in the
                 ' code box.
@@ -307,7 +307,7 @@ Public Class DataModification
     Private Sub ListView5_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView5.Click
         Dim nItem As Integer
         nItem = -1
-        If ListView5.SelectedIndices.Count > 0 Then nItem = CType(ListView5.SelectedIndices(0), Integer)
+        If ListView5.SelectedIndices.Count > 0 Then nItem = ListView5.SelectedIndices(0)
         If nItem <> -1 Then
             mvar_data.setValue(Integer.Parse(ListView5.Items(nItem).SubItems(1).Text))
             Lbl_listval.Text = CType(ListView5.Items(nItem).Tag, data).getValue.ToString

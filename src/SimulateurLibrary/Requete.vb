@@ -281,7 +281,7 @@ Public Class Requete
         Dim i As Integer
         For i = LBound(mask) To UBound(mask)
             ' This produces hex pairs each preceded by a space, such as " FF 00 FF".
-            MaskString = MaskString & " " & Right("0" & Hex(mask(i)).ToString, 2)
+            MaskString = MaskString & " " & Right("0" & Hex(mask(i)), 2)
         Next i
         Return MaskString
     End Function

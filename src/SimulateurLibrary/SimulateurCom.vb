@@ -209,7 +209,7 @@ Public Class SimulateurCom
                                 errcode = dataElement.text
                                 ' A code starting with "30" changes the flow control. The response
                                 ' is then rebuilt with the flag set to True and sent again.
-                                If (errcode.Substring(0, 2).ToString = "30") Then
+                                If (errcode.Substring(0, 2) = "30") Then
                                     Pere.fonc.ChangeFlowControl(errcode)
                                     If Me.CheckBox1.Checked Then Me.TextBox1.Text &= vbCrLf & "Flow Control Error : " & dataElement.text & vbCrLf
                                     If Me.CheckBox1.Checked Then Me.TextBox1.Text &= vbCrLf & "Read error tag :" & rFc.selectSingleNode("e").text
@@ -224,7 +224,7 @@ Public Class SimulateurCom
                                         Continue Do
                                     End Try
                                     dataElement = domdoc2.selectSingleNode("/can/x/r[@n = 's']/d")
-                                ElseIf (errcode.Substring(0, 1).ToString <> "0" And errcode.Substring(0, 1).ToString <> "1") Then
+                                ElseIf (errcode.Substring(0, 1) <> "0" And errcode.Substring(0, 1) <> "1") Then
                                     dataElement = Nothing
                                 End If
                             Else
