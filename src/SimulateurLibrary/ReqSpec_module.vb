@@ -136,7 +136,7 @@ Partial Public Class ReqSpec_module
         SelectedRequest.addAnswer(SelectedRequest.getFixedAnswer(Nothing))
     End Sub
 
-    Private Sub DtC_Control1_DTCAdded() Handles DtC_Control1.DTCListChanged
+    Private Sub DtC_Control1_DTCListChanged() Handles DtC_Control1.DTCListChanged
         With SelectedRequest
             Dim dataPos As DDT2000BuilderLibXml.DataPositionItem
             Dim bitLen As Integer
@@ -226,7 +226,7 @@ Partial Public Class ReqSpec_module
     Private Sub DtC_Control1_DataChanged() Handles DtC_Control1.DataChanged
 
         ' Any data edit rebuilds the whole DTC answer from the current list.
-        DtC_Control1_DTCAdded()
+        DtC_Control1_DTCListChanged()
 
     End Sub
 
