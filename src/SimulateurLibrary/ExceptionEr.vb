@@ -7,8 +7,8 @@ Public Class ExceptionEr
     Private CodeErreur As Double
     Private Text As String
 
-    Public Sub New(ByVal invalidscale As Double, ByVal text As String)
-        Me.CodeErreur = invalidscale
+    Public Sub New(ByVal codeErreur As Double, ByVal text As String)
+        Me.CodeErreur = codeErreur
         Me.Text = text
     End Sub
 
