@@ -100,9 +100,9 @@ Public Class BufferDescription
                 Return (ds)
             End If
             ' Enumerated data
-            Dim ListList1 As XPathNodeIterator = bits.Select("*[local-name()='List']")
-            ListList1.MoveNext()
-            Dim ListInfo As XPathNavigator = ListList1.Current
+            Dim ListList As XPathNodeIterator = bits.Select("*[local-name()='List']")
+            ListList.MoveNext()
+            Dim ListInfo As XPathNavigator = ListList.Current
             Dim ds1 As New EnumeratedDataFormat(8 * ByteOffset + BitOffset, ByteCount, Endian, Signed)
             Dim ItemList As XPathNodeIterator = ListInfo.Select("*[local-name()='Item']")
             Do While ItemList.MoveNext()
