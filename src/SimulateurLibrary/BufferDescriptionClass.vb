@@ -119,7 +119,7 @@ Public Class BufferDescription
             ' Under Bytes, count is in bytes and defaults to 1.
             ByteCount = 1
         Else
-            ByteCount = CInt(countB) * 1
+            ByteCount = CInt(countB)
         End If
         ' Only ascii="1" selects ASCII text; anything else gives raw hex.
         If StrComp(Bycount.GetAttribute("ascii", ""), "1") = 0 Then
