@@ -359,73 +359,73 @@ Public Class d2kDatabaseSelector
     ''' </summary>
     Public ReadOnly Property CurrentFunctionName() As String
         Get
-            Return CStr(If(displayDatabase Is Nothing, "", displayDatabase.CurrentFunctionName))
+            Return If(displayDatabase Is Nothing, "", displayDatabase.CurrentFunctionName)
         End Get
     End Property
 
     Public ReadOnly Property CurrentFunctionAddress() As Integer
         Get
-            Return CInt(If(displayDatabase Is Nothing, -1, displayDatabase.CurrentFunctionAddress))
+            Return If(displayDatabase Is Nothing, -1, displayDatabase.CurrentFunctionAddress)
         End Get
     End Property
     Public ReadOnly Property CurrentFunctionCANtoolId() As Integer
         Get
-            Return CInt(If(displayDatabase Is Nothing, -1, displayDatabase.CurrentFunctionCANtoolId))
+            Return If(displayDatabase Is Nothing, -1, displayDatabase.CurrentFunctionCANtoolId)
         End Get
     End Property
     Public ReadOnly Property CurrentFunctionCANecuId() As Integer
         Get
-            Return CInt(If(displayDatabase Is Nothing, -1, displayDatabase.CurrentFunctionCANecuId))
+            Return If(displayDatabase Is Nothing, -1, displayDatabase.CurrentFunctionCANecuId)
         End Get
     End Property
     Public ReadOnly Property CurrentEcuName() As String
         Get
-            Return CStr(If(displayDatabase Is Nothing, "", displayDatabase.CurrentEcuName))
+            Return If(displayDatabase Is Nothing, "", displayDatabase.CurrentEcuName)
         End Get
     End Property
     Public ReadOnly Property CurrentEcuHref() As System.Uri
         Get
-            Return CType(If(displayDatabase Is Nothing, Nothing, displayDatabase.CurrentEcuHref), System.Uri)
+            Return If(displayDatabase Is Nothing, Nothing, displayDatabase.CurrentEcuHref)
         End Get
     End Property
     Public ReadOnly Property CurrentEcuDescription() As String
         Get
-            Return CStr(If(displayDatabase Is Nothing, "", displayDatabase.CurrentEcuDescription))
+            Return If(displayDatabase Is Nothing, "", displayDatabase.CurrentEcuDescription)
         End Get
     End Property
     Public ReadOnly Property CurrentEcuProtocol() As String
         Get
-            Return CStr(If(displayDatabase Is Nothing, "", displayDatabase.CurrentEcuProtocol))
+            Return If(displayDatabase Is Nothing, "", displayDatabase.CurrentEcuProtocol)
         End Get
     End Property
     Public ReadOnly Property CurrentEcuDeposit() As String
         Get
-            Return CStr(If(displayDatabase Is Nothing, "", displayDatabase.CurrentEcuDeposit))
+            Return If(displayDatabase Is Nothing, "", displayDatabase.CurrentEcuDeposit)
         End Get
     End Property
     Public ReadOnly Property CurrentEcuOfficialization() As String
         Get
-            Return CStr(If(displayDatabase Is Nothing, "", displayDatabase.CurrentEcuOfficialization))
+            Return If(displayDatabase Is Nothing, "", displayDatabase.CurrentEcuOfficialization)
         End Get
     End Property
     Public ReadOnly Property CurrentProjectName() As String
         Get
-            Return CStr(If(displayDatabase Is Nothing, "", displayDatabase.projectName))
+            Return If(displayDatabase Is Nothing, "", displayDatabase.projectName)
         End Get
     End Property
     Public ReadOnly Property CurrentProjectCode() As String
         Get
-            Return CStr(If(displayDatabase Is Nothing, "", displayDatabase.projectCode))
+            Return If(displayDatabase Is Nothing, "", displayDatabase.projectCode)
         End Get
     End Property
     Public ReadOnly Property CurrentProjectPicture() As System.Uri
         Get
-            Return CType(If(displayDatabase Is Nothing, Nothing, displayDatabase.projectPicture), System.Uri)
+            Return If(displayDatabase Is Nothing, Nothing, displayDatabase.projectPicture)
         End Get
     End Property
     Public ReadOnly Property CurrentProjectAddressing() As System.Uri
         Get
-            Return CType(If(displayDatabase Is Nothing, Nothing, displayDatabase.projectAddressing), System.Uri)
+            Return If(displayDatabase Is Nothing, Nothing, displayDatabase.projectAddressing)
         End Get
     End Property
 
@@ -671,7 +671,7 @@ Public Class d2kDatabaseSelector
 
     Private Sub DisplayDatabaseZone(ByVal tabZones As SiteParameters.Zones, ByVal zoneName As String)
         '
-        If Not CType(displayDatabase, displayDatabase) Is Nothing Then
+        If Not displayDatabase Is Nothing Then
             TabControlZone.SelectedTab.Controls.Remove(displayDatabase)
             ' Disposing the old view means only one instance stays live. Assigning the WithEvents
             ' field below moves the forwarding handlers to the new one.
