@@ -597,11 +597,11 @@ Public Class d2kEcuList
     For Each oNode In SrcNode.ChildNodes
       Select Case oNode.NodeType
         Case XmlNodeType.CDATA
-          CType(destNode, XmlNode).AppendChild(destOdoc.CreateCDataSection(oNode.Value))
+          destNode.AppendChild(destOdoc.CreateCDataSection(oNode.Value))
         Case XmlNodeType.Element
-          CType(destNode, XmlNode).AppendChild(CopyNode(destOdoc, oNode))
+          destNode.AppendChild(CopyNode(destOdoc, oNode))
         Case XmlNodeType.Text
-          CType(destNode, XmlNode).AppendChild(destOdoc.CreateTextNode(oNode.Value))
+          destNode.AppendChild(destOdoc.CreateTextNode(oNode.Value))
       End Select
     Next
 
@@ -1046,11 +1046,11 @@ Public Class d2kEcuList
   End Function
 
   Public Function GetFctName(ByVal fctNode As XmlNode) As String
-    Return CStr(fctNode.SelectSingleNode("@" & C_EL_FCT_NAME_A).Value)
+    Return fctNode.SelectSingleNode("@" & C_EL_FCT_NAME_A).Value
   End Function
 
   Public Function GetTargetName(ByVal targetNode As XmlNode) As String
-    Return CStr(targetNode.SelectSingleNode("@" & C_EL_TGT_NAME_A).Value)
+    Return targetNode.SelectSingleNode("@" & C_EL_TGT_NAME_A).Value
   End Function
 
 
@@ -1060,7 +1060,7 @@ Public Class d2kEcuList
     ' Only the first text child is returned, or "" when the element is absent or empty.
     ' GetTargetDescription and GetTargetOfficialisation behave the same way.
     If Not oElt Is Nothing AndAlso Not oElt.SelectSingleNode("text()") Is Nothing Then
-      Return CStr(oElt.SelectSingleNode("text()").Value)
+      Return oElt.SelectSingleNode("text()").Value
     Else
       Return ""
     End If
@@ -1070,7 +1070,7 @@ Public Class d2kEcuList
     Dim oElt As XmlElement = CType(targetNode.SelectSingleNode(C_EL_TGT_DESC), XmlElement)
 
     If Not oElt Is Nothing AndAlso Not oElt.SelectSingleNode("text()") Is Nothing Then
-      Return CStr(oElt.SelectSingleNode("text()").Value)
+      Return oElt.SelectSingleNode("text()").Value
     Else
       Return ""
     End If
@@ -1081,7 +1081,7 @@ Public Class d2kEcuList
     Dim oElt As XmlElement = CType(targetNode.SelectSingleNode(C_EL_TGT_OFFD), XmlElement)
 
     If Not oElt Is Nothing AndAlso Not oElt.SelectSingleNode("text()") Is Nothing Then
-      Return CStr(oElt.SelectSingleNode("text()").Value)
+      Return oElt.SelectSingleNode("text()").Value
     Else
       Return ""
     End If
@@ -1095,12 +1095,12 @@ Public Class d2kEcuList
     If oAttr Is Nothing Then
       Return ""
     Else
-      Return CStr(oAttr.Value)
+      Return oAttr.Value
     End If
   End Function
 
   Public Function GetTargetHref(ByVal targetNode As XmlNode) As String
-    Return CStr(targetNode.SelectSingleNode("@" & C_EL_TGT_HREF_A).Value)
+    Return targetNode.SelectSingleNode("@" & C_EL_TGT_HREF_A).Value
   End Function
 
   Public Function GetTargetFctNode(ByVal targetNode As XmlNode) As XmlElement
