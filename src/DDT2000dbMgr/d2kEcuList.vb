@@ -727,8 +727,8 @@ Public Class d2kEcuList
     ByRef ExactIdDiag As Int32, ByRef ExactIdSupp As String, _
     ByRef ExactIdAppl As String, ByRef ExactIdVers As String) As XmlElement
 
-    Dim vAppAsIntergerAbove As Long
-    Dim vAppAsIntergerUnder As Long
+    Dim lRequestedAppl As Long
+    Dim lRequestedVersion As Long
     Dim vDiag As Long
     Dim vSupp As String
     Dim vAppl As Long
@@ -764,10 +764,8 @@ Public Class d2kEcuList
       Else
 
         ' convert application and version to integers
-        vAppAsIntergerAbove = CLng(Val("&h" & Application & "&"))
-        ' From here vAppAsIntergerAbove holds the requested application and vAppAsIntergerUnder
-        ' the requested version, both as numbers.
-        vAppAsIntergerUnder = CLng(Val("&h" & Version & "&"))
+        lRequestedAppl = CLng(Val("&h" & Application & "&"))
+        lRequestedVersion = CLng(Val("&h" & Version & "&"))
 
         ' if no perfect match, need to find closest one
         Dim oListTarget As XmlNodeList = oEltFunction.SelectNodes(C_EL_TARGET)
@@ -795,7 +793,7 @@ Public Class d2kEcuList
           ' more than one target
           ' first : find diag, supp and app matched targets
           Dim oEltCur As XmlElement
-          Dim lVersionCurAbove As Long
+          Dim lVersionCur As Long
 
           ' initialize for retaining the highest version under
           Dim oEltRetainedUnder As XmlElement = Nothing
@@ -814,39 +812,39 @@ Public Class d2kEcuList
               vDiag = CLng(.SelectSingleNode("@" & C_EL_TGT_AUTOI_DIAG_A).Value)
               vSupp = .SelectSingleNode("@" & C_EL_TGT_AUTOI_SUPP_A).Value
               vAppl = CLng(Val("&h" & .SelectSingleNode("@" & C_EL_TGT_AUTOI_SOFT_A).Value & "&"))
-              lVersionCurAbove = CLng(Val("&h" & .SelectSingleNode("@" & C_EL_TGT_AUTOI_VERS_A).Value & "&"))
+              lVersionCur = CLng(Val("&h" & .SelectSingleNode("@" & C_EL_TGT_AUTOI_VERS_A).Value & "&"))
             End With
 
             ' Only AutoIdents with the same diagnostic, supplier and application are ranked. A
             ' version numerically equal to the requested one (e.g. "020a" for "020A") ranks as the
             ' highest under. Example: a requested version 0205 with candidates 0203, 0204 and 0210
             ' keeps 0204 as under and 0210 as above.
-            If (vDiag = Diagnostic And vSupp = Supplier And vAppl = vAppAsIntergerAbove) Then
+            If (vDiag = Diagnostic And vSupp = Supplier And vAppl = lRequestedAppl) Then
 
               ' cope with highest version under (or equal)
-              If lVersionCurAbove <= vAppAsIntergerUnder Then
+              If lVersionCur <= lRequestedVersion Then
                 If oEltRetainedUnder Is Nothing Then
                   ' first object under
-                  lVersionRetainedUnder = lVersionCurAbove
+                  lVersionRetainedUnder = lVersionCur
                   oEltRetainedUnder = oEltCur
                 Else
                   ' need to compare first
-                  If lVersionCurAbove > lVersionRetainedUnder Then
-                    lVersionRetainedUnder = lVersionCurAbove
+                  If lVersionCur > lVersionRetainedUnder Then
+                    lVersionRetainedUnder = lVersionCur
                     oEltRetainedUnder = oEltCur
                   End If
                 End If
 
                 ' cope with lowest version above
-              ElseIf lVersionCurAbove > vAppAsIntergerUnder Then
+              ElseIf lVersionCur > lRequestedVersion Then
                 If oEltRetainedAbove Is Nothing Then
                   ' first object above
-                  lVersionRetainedAbove = lVersionCurAbove
+                  lVersionRetainedAbove = lVersionCur
                   oEltRetainedAbove = oEltCur
                 Else
                   ' need to compare first
-                  If lVersionCurAbove < lVersionRetainedAbove Then
-                    lVersionRetainedAbove = lVersionCurAbove
+                  If lVersionCur < lVersionRetainedAbove Then
+                    lVersionRetainedAbove = lVersionCur
                     oEltRetainedAbove = oEltCur
                   End If
                 End If
@@ -888,13 +886,13 @@ Public Class d2kEcuList
             ' retrieve version, supp and app
             vSupp = oEltCur.SelectSingleNode("@" & C_EL_TGT_AUTOI_SUPP_A).Value
             vAppl = CLng(Val("&h" & oEltCur.SelectSingleNode("@" & C_EL_TGT_AUTOI_SOFT_A).Value & "&"))
-            lVersionCurAbove = CLng(Val("&h" & oEltCur.SelectSingleNode("@" & C_EL_TGT_AUTOI_VERS_A).Value & "&"))
+            lVersionCur = CLng(Val("&h" & oEltCur.SelectSingleNode("@" & C_EL_TGT_AUTOI_VERS_A).Value & "&"))
 
             ' Supplier and application must match. An equal version returns at once, with the
             ' ExactId outputs taken from it.
-            If (vSupp = Supplier And vAppl = vAppAsIntergerAbove) Then
+            If (vSupp = Supplier And vAppl = lRequestedAppl) Then
               ' categorize into two sets
-              If lVersionCurAbove = vAppAsIntergerUnder Then
+              If lVersionCur = lRequestedVersion Then
 
                 ' if a perfect match (supp, app, version) exists, take it
                 With oEltCur
@@ -907,29 +905,29 @@ Public Class d2kEcuList
 
               Else
                 ' need to find highest version under first
-                If lVersionCurAbove < vAppAsIntergerUnder Then
+                If lVersionCur < lRequestedVersion Then
                   ' cope with highest version under
                   If oEltRetainedUnder Is Nothing Then
                     ' first object under
-                    lVersionRetainedUnder = lVersionCurAbove
+                    lVersionRetainedUnder = lVersionCur
                     oEltRetainedUnder = oEltCur
                   Else
                     ' need to compare first
-                    If lVersionCurAbove > lVersionRetainedUnder Then
-                      lVersionRetainedUnder = lVersionCurAbove
+                    If lVersionCur > lVersionRetainedUnder Then
+                      lVersionRetainedUnder = lVersionCur
                       oEltRetainedUnder = oEltCur
                     End If
                   End If
-                ElseIf lVersionCurAbove > vAppAsIntergerUnder Then
+                ElseIf lVersionCur > lRequestedVersion Then
                   ' cope with lowest version above
                   If oEltRetainedAbove Is Nothing Then
                     ' first object above
-                    lVersionRetainedAbove = lVersionCurAbove
+                    lVersionRetainedAbove = lVersionCur
                     oEltRetainedAbove = oEltCur
                   Else
                     ' need to compare first
-                    If lVersionCurAbove < lVersionRetainedAbove Then
-                      lVersionRetainedAbove = lVersionCurAbove
+                    If lVersionCur < lVersionRetainedAbove Then
+                      lVersionRetainedAbove = lVersionCur
                       oEltRetainedAbove = oEltCur
                     End If
                   End If
