@@ -616,7 +616,7 @@ Public Class d2kEcuList
   Private Function DetecteProtocol(ByVal oElt As XmlElement, ByVal nsmgr As XmlNamespaceManager) As String
     On Error Resume Next
     Dim sResult As String
-    Dim y As Long
+    Dim lMultipoint As Long
 
     ' A CAN element wins even when K is also present.
     Dim eltCAN As XmlElement = oElt.SelectSingleNode(C_ParamCAN, nsmgr)
@@ -632,20 +632,20 @@ Public Class d2kEcuList
         Else
           Dim eltKWP As XmlElement = eltK.SelectSingleNode(C_ParamKWP, nsmgr)
           If Not eltKWP Is Nothing Then
-            ' y is set first so that, if the next line fails on a missing Multipoint attribute, y
-            ' stays 0 and the result reads as mono point or Type I.
-            y = 0
-            y = CLng(eltKWP.SelectSingleNode("@" & C_ParamMultipoint).Value)
+            ' lMultipoint is set first so that, if the next line fails on a missing Multipoint
+            ' attribute, it stays 0 and the result reads as mono point or Type I.
+            lMultipoint = 0
+            lMultipoint = CLng(eltKWP.SelectSingleNode("@" & C_ParamMultipoint).Value)
             If Not eltKWP.SelectSingleNode(C_ParamISO8, nsmgr) Is Nothing Then
               ' ISO9141
-              If y = 0 Then
+              If lMultipoint = 0 Then
                 sResult = "KWP2000 Init 5 Baud Type I"
               Else
                 sResult = "KWP2000 Init 5 Baud Type I and II"
               End If
             Else
               ' KWP2000
-              If y = 0 Then
+              If lMultipoint = 0 Then
                 sResult = "KWP2000 FastInit MonoPoint"
               Else
                 sResult = "KWP2000 FastInit MultiPoint"
