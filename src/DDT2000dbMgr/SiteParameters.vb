@@ -110,15 +110,12 @@ Public Class SiteParameters
     ' return is a XMLElement of type "parameter"
     '------------------------------
     Public Function GetSiteNode(ByVal siteName As String) As XmlNode
-        Dim node As XmlNode
-
         If oDoc Is Nothing Then Throw New Exception("Parameters file not define")
 
         ' select the siteName node in the parameters.xml file
         ' ===================================================
 
-        node = oDoc.SelectSingleNode(C_NODE_PARAMETER & "/" & siteName)
-        Return node
+        Return oDoc.SelectSingleNode(C_NODE_PARAMETER & "/" & siteName)
     End Function
 
     '------------------------------

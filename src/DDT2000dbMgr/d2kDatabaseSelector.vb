@@ -560,10 +560,8 @@ Public Class d2kDatabaseSelector
         ' retrieve last selected path
         Try
 
-            Dim id As String
-            id = GetRegisterLocalFolder()
             ' Registry read errors are ignored; the dialog just opens without a preset.
-            CustomFolderSelector.SelectedPath = id
+            CustomFolderSelector.SelectedPath = GetRegisterLocalFolder()
 
         Catch ex As Exception
 

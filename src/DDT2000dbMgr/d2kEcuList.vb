@@ -998,11 +998,9 @@ Public Class d2kEcuList
   End Function
 
   Public Function FindTargetByName(ByVal name As String) As XmlElement
-    Dim oElt As XmlElement = Nothing
     ' This returns the first target with that Name across all functions. A double quote in the
     ' name is joined in as '"' through concat, XPath 1.0 having no escape within a literal.
-    oElt = odocEcuList.SelectSingleNode("/" & C_EL_ROOT & "/" & C_EL_FUNCTION & "/" & C_EL_TARGET & "[@" & C_EL_TGT_NAME_A & " = concat(""" & Replace(name, """", """, '""', """) & """, '')]")
-    FindTargetByName = oElt
+    Return odocEcuList.SelectSingleNode("/" & C_EL_ROOT & "/" & C_EL_FUNCTION & "/" & C_EL_TARGET & "[@" & C_EL_TGT_NAME_A & " = concat(""" & Replace(name, """", """, '""', """) & """, '')]")
   End Function
 
   Public Function FindTargetListByProjectCode(ByVal projectCode As String) As XmlNodeList
