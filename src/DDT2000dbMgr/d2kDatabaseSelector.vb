@@ -73,13 +73,13 @@ Public Class d2kDatabaseSelector
         Return False
     End Function
 
-    Private Sub SetRegisterLocalFolderSelected(ByVal LocalFolder As Boolean)
+    Private Sub SetRegisterLocalFolderSelected(ByVal LocalSelected As Boolean)
         Dim registryKey As RegistryKey
         registryKey = Registry.CurrentUser.OpenSubKey(C_REG_LOCALFOLDER_KEY_ROOT, True)
 
         If Not (registryKey Is Nothing) Then
             ' Stored as the string "-1" or "0", which is the form the reader above expects.
-            registryKey.SetValue(C_REG_LOCALFOLDER_SELECTED, IIf(LocalFolder, "-1", "0"))
+            registryKey.SetValue(C_REG_LOCALFOLDER_SELECTED, IIf(LocalSelected, "-1", "0"))
             registryKey.Close()
         End If
     End Sub
@@ -97,12 +97,12 @@ Public Class d2kDatabaseSelector
         End Using
         Return ""
     End Function
-    Private Sub SetRegisterLastZone(ByVal LocalFolder As String)
+    Private Sub SetRegisterLastZone(ByVal LastZone As String)
         Dim registryKey As RegistryKey
         registryKey = Registry.CurrentUser.OpenSubKey(C_REG_LOCALFOLDER_KEY_ROOT, True)
 
         If Not (registryKey Is Nothing) Then
-            registryKey.SetValue(C_REG_LASTZONE, LocalFolder)
+            registryKey.SetValue(C_REG_LASTZONE, LastZone)
             registryKey.Close()
         End If
     End Sub
