@@ -413,7 +413,7 @@ Public Class SiteParameters
         Private mvar_name As String
         Private mvar_rootUrl As Uri
         Private mvar_EcuListUrl As Uri
-        Private mvar_DefaultZoneFunctionsListUrl As Uri
+        Private mvar_FunctionsListUrl As Uri
         Private mvar_ProjectsListUrl As Uri
         Private mvar_ProjectsUrl As Uri
 
@@ -479,10 +479,10 @@ Public Class SiteParameters
 
         Public Property FunctionsListUrl() As Uri
             Get
-                Return mvar_DefaultZoneFunctionsListUrl
+                Return mvar_FunctionsListUrl
             End Get
             Set(ByVal Value As Uri)
-                mvar_DefaultZoneFunctionsListUrl = Value
+                mvar_FunctionsListUrl = Value
             End Set
         End Property
 
