@@ -59,14 +59,14 @@ Public Class d2kprojects
         mvar_Manufacturers.Add(manufacturer.Name, manufacturer)
     End Sub
 
-    Public Function GetProjectByCode(ByVal proJectCode As String) As Project
+    Public Function GetProjectByCode(ByVal projectCode As String) As Project
         Dim man As Manufacturer
         Dim prj As Project
 
         ' Hashtable order is unspecified. If two manufacturers share a code, which project is
         ' returned is not defined.
         For Each man In mvar_Manufacturers.Values
-            prj = man.item(proJectCode)
+            prj = man.item(projectCode)
             If Not prj Is Nothing Then
                 Return prj
             End If
