@@ -313,7 +313,7 @@ Public Class SiteParameters
     End Function
 
     Private Function ReadZoneField(ByVal name As String, ByVal Node As XmlNode) As Zone
-        Dim list As New Zone(name)
+        Dim zone As New Zone(name)
         Dim nodeField As XmlNode
         Dim nodeChild As XmlNode
         Dim nodeUrl As XmlNode
@@ -321,13 +321,13 @@ Public Class SiteParameters
 
         nodeField = Node.SelectSingleNode("url")
         If Not nodeField Is Nothing Then
-            list.rootUrl = New Uri(nodeField.SelectSingleNode("text()").Value)
+            zone.rootUrl = New Uri(nodeField.SelectSingleNode("text()").Value)
 
             nodeChild = Node.SelectSingleNode(C_NODE_ECULIST)
 
             If Not nodeChild Is Nothing Then
                 ' eculist is build with the root path
-                list.ecuListUrl = New Uri(list.rootUrl, list.rootUrl.AbsolutePath & "/" & nodeChild.SelectSingleNode("text()").Value)
+                zone.ecuListUrl = New Uri(zone.rootUrl, zone.rootUrl.AbsolutePath & "/" & nodeChild.SelectSingleNode("text()").Value)
             End If
         End If
 
@@ -337,7 +337,7 @@ Public Class SiteParameters
         ' it must be an absolute address.
         If Not nodeField Is Nothing Then
             ' this path is like node REF ECULIST
-            list.FunctionsListUrl = New Uri(nodeField.SelectSingleNode("text()").Value)
+            zone.FunctionsListUrl = New Uri(nodeField.SelectSingleNode("text()").Value)
         End If
 
         nodeChild = Node.SelectSingleNode(C_NODE_PRJLIST_NODE)
@@ -346,14 +346,14 @@ Public Class SiteParameters
             If Not nodeUrl Is Nothing Then
                 ' store the root path of projects.xml file
                 ' ====================================
-                list.ProjectsUrl = New Uri(nodeUrl.SelectSingleNode("text()").Value)
+                zone.ProjectsUrl = New Uri(nodeUrl.SelectSingleNode("text()").Value)
 
                 ' store the projects.xml file name with root of path
                 ' ====================================
                 nodeFile = nodeChild.SelectSingleNode(C_NODE_PRJLIST_FILE)
 
                 If Not nodeFile Is Nothing Then
-                    list.ProjectsListUrl = New Uri(list.ProjectsUrl, list.ProjectsUrl.AbsolutePath & "/" & nodeFile.SelectSingleNode("text()").Value)
+                    zone.ProjectsListUrl = New Uri(zone.ProjectsUrl, zone.ProjectsUrl.AbsolutePath & "/" & nodeFile.SelectSingleNode("text()").Value)
                 End If
             End If
         End If
@@ -361,10 +361,10 @@ Public Class SiteParameters
         ' add description fields for the current zone
         ' =======================================
         For Each nodeField In Node.SelectNodes("description/*")
-            list.AddDescription(nodeField.LocalName, nodeField.SelectSingleNode("text()").Value)
+            zone.AddDescription(nodeField.LocalName, nodeField.SelectSingleNode("text()").Value)
         Next
 
-        Return list
+        Return zone
     End Function
 
     ''' <summary>
