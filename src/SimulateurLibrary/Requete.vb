@@ -634,18 +634,15 @@ Public Class Requete
         While Hexstring.Length < (valueBytes.Length * 2)
             Hexstring = "00" & New String(Hexstring)
         End While
-        ' For signed data only the last 2 * byte count digits are kept, so -1 in 8 bits becomes
-        ' FF. Unsigned values must fit the field, or the loop below writes past the end of
-        ' valueBytes.
-        If signed Then
-            Dim Loc_hexstring((valueBytes.Length * 2) - 1) As Char
-            i = 0
-            For idx As Integer = Hexstring.Length - (valueBytes.Length * 2) To Hexstring.Length - 1
-                Loc_hexstring(i) = Hexstring(idx)
-                i += 1
-            Next
-            Hexstring = Loc_hexstring
-        End If
+        ' Only the last 2 * byte count digits are kept, so -1 in 8 bits becomes FF and 1F23 in
+        ' 8 bits becomes 23.
+        Dim Loc_hexstring((valueBytes.Length * 2) - 1) As Char
+        i = 0
+        For idx As Integer = Hexstring.Length - (valueBytes.Length * 2) To Hexstring.Length - 1
+            Loc_hexstring(i) = Hexstring(idx)
+            i += 1
+        Next
+        Hexstring = Loc_hexstring
 
         ' Bytes come out most significant first; for example, 1234 hex in 16 bits gives 12 34.
         For i = 0 To Hexstring.Length - 1 Step 2

@@ -128,6 +128,9 @@ Public Class FonctionTests
         r.UpdateData("Nibble", &HF)
         r.UpdateData("Speed", &H1234)
         Assert.Equal(New Byte() {&H61, &H1, &H34, &H12, &H2, &H3C}, r.getFixedAnswer(Nothing))
+        ' A value wider than its field keeps its low bits: 1F23 in the 2-bit Mode gives 3.
+        r.UpdateData("Mode", &H1F23)
+        Assert.Equal(&H3, r.getFixedAnswer(Nothing)(4))
         r = f.Requetes.findRequestByName("Ident")
         r.UpdateData("Mode", 2)
         Assert.Equal(&H80, r.getFixedAnswer(Nothing)(10))
